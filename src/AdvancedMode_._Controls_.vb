@@ -8,16 +8,6 @@ Partial Public Class Main
     '============================== КОНСТАНТЫ И ПЕРЕМЕННЫЕ ========================
     '==============================================================================
 
-    Public Const cmd_ADDR_SET = 14
-    Const codeSource252IsDevice = 252 '"Устройства"
-    Const codeSource254IsDevice = 254 '"Неназначенные устройства"
-    Const Msg_INVALID = 26
-    Const Msg_NORM_RE = 27
-    Const Msg_Sh_Group_ON = 141
-    Const Msg_Sh_Group_OFF = 142
-    Const Msg_Sh_INVALID_F = 230
-    Const Msg_Sh_BREAK = 12
-
     Private Function GetNameSourceDevOfCodeSourceDev(codeSourcDev As Integer) As String
         Dim ret As String = ""
         Dim i As Integer = 0

@@ -10,7 +10,7 @@ Partial Public Class Main
 
     End Sub
 
-    Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Main_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim read_str As String
         Dim i As Integer
         Dim comPortNumber As Integer

@@ -108,7 +108,7 @@ Partial Public Class Main
     ''' OverflowException.
     ''' </summary>
     Dim aDDR As Byte       ' адрес активный устройства
-    Dim uID_() As Byte
+    Dim uID_(3) As Byte
     Dim typeDevice As Integer       ' тип устройсва
     Dim subTypeDevice As Integer       ' под тип устройсва
     Dim countZoneDevice As Integer       ' количество зон (шлейфов) устройства
@@ -116,7 +116,7 @@ Partial Public Class Main
     Dim verSoftwareDevice As Integer       ' версия программного обеспечения
     Dim revHardwareDevice As Integer       ' ревизия аппаратного обеспечения
     Dim verHardwareDevice As Integer       ' версия аппаратного обеспечения
-    Dim uID_Save() As Byte
+    Dim uID_Save(3) As Byte
     Dim exitTimer2 As Boolean       ' Выход для таймера 2
     Dim flagBlockComPort As Boolean       ' Для сброса смещения регистров обмена
     Dim lengthCommand As Integer       ' 100
@@ -135,8 +135,8 @@ Partial Public Class Main
     ''' </summary>
     Const numFirstDevice As Integer = 1       ' 1-номер первого устройства в системе
     Const maxDevInSystem As Integer = 39       ' 39- максимальное количество устройств в системе
-    Dim fieldStatusNumb() As Integer       ' номер поля статуса для заполнения
-    Dim countTestTransf() As Integer       ' счетчик тестового обмена для заполнения
+    Dim fieldStatusNumb(maxDevInSystem) As Integer       ' номер поля статуса для заполнения
+    Dim countTestTransf(maxDevInSystem) As Integer       ' счетчик тестового обмена для заполнения
     Const Nfr_rep As Integer = 10       ' 10-количество статусов запросов
     Dim countTickPC As Integer       ' счётчик перерисовки ПК-компа
     Dim countTickPCforTime As Integer       ' счётчик времени перерисовки ПК-компа
@@ -258,18 +258,17 @@ Partial Public Class Main
     Dim fInp As Boolean       ' =1-Входной журнал считывается 113-ВX+22
 
     ''' <summary>
-    ''' These arrays are declared without bounds and stay Nothing until they are assigned or
-    ''' ReDim'd. Indexing them before that throws NullReferenceException.
+    ''' These arrays hold a whole frame, 0 to 100, as ReDim buf_in(100) makes it.
     ''' </summary>
-    Dim buf_in() As Byte       ' входной буфер
+    Dim buf_in(100) As Byte       ' входной буфер
     ''' <summary>
     ''' Being a Byte, this index reaches only positions 0 to 255 of buf_in. Incrementing it past 255
     ''' raises OverflowException under Visual Basic's default overflow checking rather than wrapping
     ''' to 0.
     ''' </summary>
     Dim pointerBuf_in As Byte       ' указатель на заполненный входной буфер
-    Dim buf_in_Copy() As Object       ' для копирования входного буфера
-    Dim buf_in_Copy2() As Byte       ' для копирования входного буфера
+    Dim buf_in_Copy(100) As Object       ' для копирования входного буфера
+    Dim buf_in_Copy2(100) As Byte       ' для копирования входного буфера
     Dim buf_out() As Byte       '  выходной буфер
 
     Dim conStr As String       ' Текст для вывода в консольный терминал

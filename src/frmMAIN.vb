@@ -10,67 +10,6 @@ Imports System.Threading.Thread
 Partial Public Class Main
     Inherits System.Windows.Forms.Form
 
-    Private errorLinkComNotOutMsg As Boolean
-
-    Private typeOutJM As Integer  '0-all machine 1-only specifik
-
-    Dim aDDR As Byte
-    Dim uID_() As Byte
-
-    Dim exitTimer2 As Boolean
-    Dim lengthCommand As Integer
-
-    Dim flagNoBlockEmptyComand As Boolean
-    Dim simaphorForEmptyDataPacket As Boolean
-
-    Dim countCalcStrGlob As Integer
-
-
-    Dim fieldStatusNumb() As Integer
-
-    Const directFrame As Integer = &HA5
-    Dim isBadCRC As Boolean
-
-    Public numNewAddrDevice As Byte
-    Public isPressApplyNewAddrDev As Boolean
-
-
-    Public Const cmd_PARAM_SET_ As Integer = 24
-    Public Const CMD_ADR_DEL As Integer = 72
-    Public Const cmd_116 As Integer = 25
-    Dim datTyp As Integer
-
-    Dim buf_in() As Byte
-    Dim buf_out() As Byte
-
-    Const codeSource252IsDevice As Integer = 252
-    Const codeSource254IsDevice As Integer = 254
-
-    Const Msg_INVALID As Integer = 26
-    Const Msg_NORM_RE As Integer = 27
-    Const Msg_Sh_Group_ON As Integer = 141
-    Const Msg_Sh_Group_OFF As Integer = 142
-    Const Msg_Sh_INVALID_F As Integer = 230
-
-    Private __allNumEvent As Integer
-    Private tableClarificEventCode(,) As String
-
-    Friend WithEvents tbCtrlSelectParam As System.Windows.Forms.TabControl
-    Friend WithEvents SerialPort1 As System.IO.Ports.SerialPort
-    Friend WithEvents Timer2 As System.Windows.Forms.Timer
-    Friend WithEvents tsbSetComPort As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents winMonitor As System.Windows.Forms.RichTextBox
-    Friend WithEvents stopComand As System.Windows.Forms.Button
-    Friend WithEvents setAddrDevice As System.Windows.Forms.Button
-    Friend WithEvents delAddrDevice As System.Windows.Forms.Button
-    Friend WithEvents tsbSetAddrDev As System.Windows.Forms.ToolStripButton
-    Friend WithEvents btnSaveJournEvent As System.Windows.Forms.Button
-    Friend WithEvents getJournEvent As System.Windows.Forms.Button
-    Friend WithEvents winJournEvent As System.Windows.Forms.RichTextBox
-
-
-
     '****************************************************************
 #Region " Расшифровка событий "
 
@@ -409,7 +348,7 @@ find_event:
 
     End Sub
 
-    Private Sub Main_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub Main_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         PROC_DelAddrDevice()
     End Sub
 
