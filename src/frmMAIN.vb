@@ -380,7 +380,7 @@ find_event:
 
         For i = 4 To length + 3                              'глубина шифрования -только здесь 
             k = ((k * 1103515245) + 12345) Mod 18446744073709551616D       'Простейщий линейный конгруэнтный генератор 
-            tmp = k And &HFF                   'u_char 
+            tmp = k And &HFFUL                 'u_char 
             k = tmp
             data_(i) = data_(i) Xor tmp
         Next
