@@ -23,6 +23,7 @@ Module Panel
             .GroupBy(Function(l) l.Split("="c)(0).Trim()) _
             .ToDictionary(Function(g) g.Key, Function(g) g.Select(Function(l) l.Split("="c)(1).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) CByte(x)).ToArray()).ToList())
         uID = Setting("uID")
+        Console.OutputEncoding = Text.Encoding.UTF8
         line = New FileStream(args(0), FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
         reply = New FileStream(args(0), FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
         Call New Thread(AddressOf ReadEvents) With {.IsBackground = True}.Start()
@@ -96,6 +97,7 @@ Module Panel
                 If frame.Skip(6).Take(4).SequenceEqual(uID) Then
                     address = frame(5)
                     Send(frame, False, 1, 14, frame(5))
+                    Console.WriteLine("Адрес прибора = " & address)
                 Else
                     Send(frame, False, 2, 14, frame(5))
                 End If
@@ -140,6 +142,7 @@ Module Panel
             address = -1
             readingJournal = False
             Send(frame, False, 1, 72)
+            Console.WriteLine("Адрес прибора удалён.")
         End If
     End Sub
 
