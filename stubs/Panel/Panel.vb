@@ -1,7 +1,7 @@
 ' Stand-in for the alarm panel on the other end of the serial line, which can't be had here: it
 ' answers the program's frames as ../../shared/PROTOCOL.md and the program's code describe them.
 ' Usage: mono Panel.exe <line> <settings>; <line> is the pseudo-terminal that socat pairs with the
-' program's com3, <settings> a file like panel.txt. Each line on standard input,
+' program's com3, <settings> a file like panel.txt, read again at each identification. Each line on standard input,
 ' "code zone sourceCode sourceNumber specific [mask1-8 mask9-16 mask17-24 mask25-32]", is an event
 ' stamped with the panel's clock: it goes into the journal and to the monitor.
 Module Panel
@@ -18,11 +18,11 @@ Module Panel
     Private readingJournal As Boolean
     Private line, reply As FileStream
 
+    Private settingsFile As String
+
     Sub Main(args() As String)
-        settings = File.ReadAllLines(args(1)).Where(Function(l) l.Contains("=") AndAlso Not l.StartsWith("#")) _
-            .GroupBy(Function(l) l.Split("="c)(0).Trim()) _
-            .ToDictionary(Function(g) g.Key, Function(g) g.Select(Function(l) l.Split("="c)(1).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) CByte(x)).ToArray()).ToList())
-        uID = Setting("uID")
+        settingsFile = args(1)
+        ReadSettings()
         Console.OutputEncoding = Text.Encoding.UTF8
         line = New FileStream(args(0), FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
         reply = New FileStream(args(0), FileMode.Open, FileAccess.Write, FileShare.ReadWrite, 1)
@@ -35,6 +35,14 @@ Module Panel
                 Answer(frame)
             End SyncLock
         Loop
+    End Sub
+
+    ' Настройки читаются при запуске и заново при каждом запросе идентификации.
+    Private Sub ReadSettings()
+        settings = File.ReadAllLines(settingsFile).Where(Function(l) l.Contains("=") AndAlso Not l.StartsWith("#")) _
+            .GroupBy(Function(l) l.Split("="c)(0).Trim()) _
+            .ToDictionary(Function(g) g.Key, Function(g) g.Select(Function(l) l.Split("="c)(1).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(x) CByte(x)).ToArray()).ToList())
+        uID = Setting("uID")
     End Sub
 
     Private Function Setting(key As String) As Byte()
@@ -92,6 +100,7 @@ Module Panel
         Dim size = frame(3)
         If frame(1) = Ident Then
             If size = 2 AndAlso frame(4) = 3 Then
+                ReadSettings()
                 Send(frame, False, 4, uID, Setting("type"), Setting("subtype"), Setting("zones"), Setting("versions"))
             ElseIf size = 7 AndAlso frame(4) = 14 Then
                 If frame.Skip(6).Take(4).SequenceEqual(uID) Then
@@ -112,6 +121,7 @@ Module Panel
                 Send(frame, True, 25, 65, reading.Dequeue())
             ElseIf Not readingJournal AndAlso unsent.Count > 0 Then
                 Send(frame, True, 25, 65, unsent.Dequeue())
+                Console.WriteLine("Событие передано, осталось " & unsent.Count & ".")
             Else
                 readingJournal = False
                 Send(frame, True)
