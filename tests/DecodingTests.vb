@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports GalneRex
-
 ''' <summary>Правила расшифровки событий и устройств, которые читают таблицы программы.</summary>
 Public Class DecodingTests
 

@@ -1,5 +1,3 @@
-Imports GalneRex
-
 ''' <summary>Одна проверка на каждую работу программы (../shared/JOBS.md), как её делает пользователь.</summary>
 Public Class JobsTests
 
