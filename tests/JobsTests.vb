@@ -246,7 +246,8 @@ Public Class JobsTests
     <Fact>
     Public Sub ConnectRefusesSilentLineAnd115()
         Disconnect()
-        Dim silent = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=com4 pty,raw,echo=0,link=line4") With {.UseShellExecute = False})
+        Dim silent = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=com4 pty,raw,echo=0,link=line4") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
         Try
             Ui.WaitFor(Function() File.Exists("com4"))
             SetComPort(4)

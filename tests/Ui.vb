@@ -59,11 +59,12 @@ Public NotInheritable Class Ui
             File.Delete(AppFile("addrDev.txt"))
             File.Delete("com3")
             File.Delete("panel3")
-            line = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=com3 pty,raw,echo=0,link=panel3") With {.UseShellExecute = False})
+            line = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=com3 pty,raw,echo=0,link=panel3") With {
+                .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
             WaitFor(Function() File.Exists("com3") AndAlso File.Exists("panel3"))
             StartPanel(File.ReadAllText(PanelSettings))
             If watcher Is Nothing Then
-                AddHandler AppDomain.CurrentDomain.ProcessExit, Sub(s, e) [Stop]()
+                AddHandler AppDomain.CurrentDomain.DomainUnload, Sub(s, e) [Stop]()
                 watcher = New Threading.Timer(AddressOf Watch, Nothing, 100, 100)
             End If
         End If
@@ -84,7 +85,8 @@ Public NotInheritable Class Ui
         File.WriteAllText("panel.txt", settings)
         Dim exe = Path.GetFullPath("../../../../stubs/Panel/bin/Debug/net48/Panel.exe")
         Panel = Process.Start(New ProcessStartInfo("mono", """" & exe & """ panel3 panel.txt") With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8})
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .RedirectStandardError = True,
+            .StandardOutputEncoding = Text.Encoding.UTF8})
         AddHandler Panel.OutputDataReceived, Sub(s, e)
                                                  If e.Data Is Nothing Then Return
                                                  SyncLock PanelSaid
