@@ -11,8 +11,6 @@ Public NotInheritable Class Ui
     Public Shared ReadOnly Messages As New List(Of String)
     ''' <summary>Что прибор вывел на свой терминал.</summary>
     Public Shared ReadOnly PanelSaid As New List(Of String)
-    ''' <summary>Ответ на окно сообщения с вопросом.</summary>
-    Public Shared Answer As DialogResult = DialogResult.Yes
     ''' <summary>Что сделать с открывшимся диалогом; без него диалог закрывается.</summary>
     Public Shared OnDialog As Action(Of Form)
     Public Shared Panel As Process
@@ -62,7 +60,7 @@ Public NotInheritable Class Ui
             line = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=com3 pty,raw,echo=0,link=panel3") With {
                 .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
             WaitFor(Function() File.Exists("com3") AndAlso File.Exists("panel3"))
-            StartPanel(File.ReadAllText(PanelSettings))
+            StartPanel()
             If watcher Is Nothing Then
                 AddHandler AppDomain.CurrentDomain.DomainUnload, Sub(s, e) [Stop]()
                 watcher = New Threading.Timer(AddressOf Watch, Nothing, 100, 100)
@@ -77,12 +75,10 @@ Public NotInheritable Class Ui
         [Do](Sub() AddHandler Main.ToolStripStatusLabel1.TextChanged, Sub(s, e) Status.Add(CType(s, ToolStripItem).Text))
     End Sub
 
-    Public Shared ReadOnly PanelSettings As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/Panel/panel.txt"))
-
-    ''' <summary>Запускает прибор на линии с данными настройками (текстом файла настроек).</summary>
-    Public Shared Sub StartPanel(settings As String)
+    ''' <summary>Запускает прибор на линии с копией stubs/Panel/panel.txt, которую тест может менять.</summary>
+    Private Shared Sub StartPanel()
         Dim count = PanelSaid.Count
-        File.WriteAllText("panel.txt", settings)
+        File.Copy("../../../../stubs/Panel/panel.txt", "panel.txt", True)
         Dim exe = Path.GetFullPath("../../../../stubs/Panel/bin/Debug/net48/Panel.exe")
         Panel = Process.Start(New ProcessStartInfo("mono", """" & exe & """ panel3 panel.txt") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True, .RedirectStandardError = True,
@@ -164,7 +160,7 @@ Public NotInheritable Class Ui
             SyncLock Messages
                 Messages.Add(CStr(text.GetValue(f)))
             End SyncLock
-            f.DialogResult = Answer
+            f.DialogResult = DialogResult.Yes
         ElseIf OnDialog IsNot Nothing Then
             OnDialog(f)
         Else
@@ -200,7 +196,6 @@ Public NotInheritable Class Ui
             [Do](Sub() Main.tsbSetAddrDev.PerformClick())
             OnDialog = Nothing
         End If
-        Answer = DialogResult.Yes
         Dim said = Status.Count
         [Do](Sub() Main.setAddrDevice.PerformClick())
         WaitFor(Function() Status.Skip(said).Any(Function(t) t.Contains("новый адрес прибора")))

@@ -72,23 +72,19 @@ Module Panel
         Loop
     End Sub
 
-    Private Function ReadByte() As Integer
-        Return line.ReadByte()
-    End Function
-
     ' Кадр ПК: A5, адрес, статус, размер n, n байтов данных, контрольная сумма.
     Private Function ReadFrame() As Byte()
         Do
-            Dim b = ReadByte()
+            Dim b = line.ReadByte()
             If b < 0 Then Return Nothing
             If b <> &HA5 Then Continue Do
             Dim frame As New List(Of Byte) From {CByte(b)}
             For i = 1 To 3
-                b = ReadByte() : If b < 0 Then Return Nothing
+                b = line.ReadByte() : If b < 0 Then Return Nothing
                 frame.Add(CByte(b))
             Next
             For i = 0 To frame(3)
-                b = ReadByte() : If b < 0 Then Return Nothing
+                b = line.ReadByte() : If b < 0 Then Return Nothing
                 frame.Add(CByte(b))
             Next
             Dim f = frame.ToArray()
