@@ -303,7 +303,7 @@ Partial Public Class Main
                         Dim codeMessage As Integer = 0
                         Dim tIUF As Int64 = 0
                         Dim dT As DateTime
-                        codeMessage = buf_in(5) + (buf_in(6) << 0)
+                        codeMessage = buf_in(5) + (CInt(buf_in(6)) << 8)
                         ToolStripStatusLabel1.Text = "Получили параметрическую запись от прибора. "
                         Select Case codeMessage
                             Case 1 ''Перезапуск ЭБ в 1-й зоне

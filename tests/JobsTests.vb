@@ -142,10 +142,32 @@ Public Class JobsTests
         Return Ui.Get(Function() M.lbTimeDevice.Text)
     End Function
 
+    ''' <summary>Разбирает кадр прибора так, как его оставляет приём с линии; возвращает исключение разбора.</summary>
+    Private Shared Function Receive(frame As Byte()) As Exception
+        Return Ui.Get(Function()
+                          Dim field = Function(name As String) GetType(Main).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
+                          Dim buffer(100) As Byte
+                          frame.CopyTo(buffer, 0)
+                          field("buf_in").SetValue(M, buffer)
+                          field("datTyp").SetValue(M, CInt(frame(4)))
+                          field("fInp").SetValue(M, True)
+                          Try
+                              GetType(Main).GetMethod("Timer2_Tick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(M, {M, EventArgs.Empty})
+                              Return Nothing
+                          Catch ex As TargetInvocationException
+                              Return ex.InnerException
+                          End Try
+                      End Function)
+    End Function
+
     <Fact>
     Public Sub ClockIsRead()
         Ui.Connect()
-        Assert.Matches("^\d\d:\d\d:\d\d     \d\d\.\d\d\.\d{4}$", ReadClock())
+        Dim clock = ReadClock()
+        Assert.Matches("^\d\d:\d\d:\d\d     \d\d\.\d\d\.\d{4}$", clock)
+        ' Параметрическая запись с кодом 255 + 1 * 256 - не часы прибора.
+        Assert.Null(Receive({&H5A, 19, 0, 7, 23, 255, 1, 0, 0, 0, 0}))
+        Assert.Equal(clock, Ui.Get(Function() M.lbTimeDevice.Text))
     End Sub
 
     <Fact>
