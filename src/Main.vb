@@ -400,5 +400,5 @@ Partial Public Class Main
         {"230", "Авария прибора", "6", "Авария прибора, зона", "(прибор)"},
         {"231", "Норма", "0", "Норма зоны", ""}}       ' таблица наименований событий: код, наименование, уточнение, текст до зоны, текст после источника
 
-    Public Declare Function GetTickCount Lib "kernel32" () As Long
+    Public Declare Function GetTickCount Lib "kernel32" () As UInteger
 End Class
