@@ -241,6 +241,8 @@ Partial Public Class Main
                     If Ciphering(uID_, fieldStatusNumb(0), buf_in) <> 1 Then
                         ''Неудачное шифрование
                         MsgBox("Неудачно зашифрован/расшифрован пакет данных!", MsgBoxStyle.Critical, "Внимание!")
+                        fInp = False
+                        Timer2.Enabled = True
                         Exit Sub
                     Else
                         '' Удачное шифрование
