@@ -220,8 +220,8 @@ find_event:
         Dim date1 As Date
         Dim date2 As Date
 
-        date2 = CDate("14.08.1959")
-        date1 = CDate("01.01.1970")
+        date2 = #8/14/1959#
+        date1 = #1/1/1970#
 
         convertUnixToEasyDate = CDate(DateAdd(DateInterval.Second, unixDate, date1))
 

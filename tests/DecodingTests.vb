@@ -67,4 +67,15 @@ Public Class DecodingTests
         Assert.EndsWith(" Ключ ТМ 2 Номера зон: 1, 2,  ID ключа: 3C 32 28 1E 14 A" & vbCr, Decode("convPacketDataBrlOrKeyTMToStr", 2, 14, 3, 0, 10, 20, 30, 40, 50, 60))
     End Sub
 
+    <Fact>
+    Public Sub UnixSecondsBecomeDateInAnyCulture()
+        Dim culture = Thread.CurrentThread.CurrentCulture
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Assert.Equal(New Date(1970, 1, 2, 0, 0, 5), Ui.Main.convertUnixToEasyDate(86405))
+        Finally
+            Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
 End Class
