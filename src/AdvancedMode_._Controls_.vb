@@ -224,7 +224,7 @@ Partial Public Class Main
             If year.ToString.Length = 0 Then s6 = "200" & year.ToString
             If year.ToString.Length = 1 Then s6 = "200" & year.ToString
             If year.ToString.Length = 2 Then s6 = "20" & year.ToString
-            s6 = year.ToString
+            If year.ToString.Length > 2 Then s6 = year.ToString
 
             ret = ret & h & ":" & m & ":" & S & "   " & s3 & "." & s5 & "." & s6 & vbTab
         End If
