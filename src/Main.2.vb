@@ -55,7 +55,7 @@ Partial Public Class Main
         ' elements.
         For i = 0 To maxDevInSystem
             fieldStatusNumb(i) = 0
-            countTestTransf(1) = 0
+            countTestTransf(i) = 0
         Next
 
 
