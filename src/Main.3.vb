@@ -79,7 +79,7 @@ Partial Public Class Main
 
                     End If
 
-                    If pointerBuf_in = 3 Then Exit While
+                    If pointerBuf_in = 4 Then Exit While
                 End While
 
                 '' Выставляем диреционный статус значительно (в том числе и интерфейс должен обновиться)
