@@ -586,7 +586,7 @@ STEP1:
                 If ((b_Input Xor c_out) And &H1) Then
 
                     c_out >>= 1
-                    c_out = c_out Xor Msg_Sh_BREAK   'POLIN _CDMA
+                    c_out = c_out Xor &HC   'POLIN _CDMA
                     ' The right shift always clears bit 7, so bit 7 ends up set only on this
                     ' branch.
                     c_out = c_out Or &H80        'FLAG_LINE | POLIN_CDMA; 
@@ -653,12 +653,12 @@ STEP1:
 
     Private Sub bodyConfRTC(ByVal unixTime_ As Long)
 
-        ReDim buf_out(cmd_PARAM_RESP_ - 1)
+        ReDim buf_out(22)
 
         buf_out(0) = directFrame
         buf_out(1) = aDDR
         buf_out(2) = (64 Or (fieldStatusNumb(0) And 15))
-        buf_out(3) = indexBeginCodSourceInString
+        buf_out(3) = 18
         buf_out(4) = cmd_PARAM_SET_
         buf_out(5) = 1
         buf_out(6) = 0
@@ -667,15 +667,15 @@ STEP1:
         buf_out(7) = unixTime_ And &HFF
         buf_out(8) = (unixTime_ >> 8) And &HFF
         buf_out(9) = (unixTime_ >> 16) And &HFF
-        buf_out(10) = (unixTime_ >> cmd_PARAM_SET_) And &HFF
+        buf_out(10) = (unixTime_ >> 24) And &HFF
 
-        For byt_ = 1 To indexBeginCodZonInString
+        For byt_ = 1 To 11
             buf_out(10 + byt_) = 0
         Next
-        ' buf_out(22) must exist, so cmd_PARAM_RESP_ must be at least 23, and the zero fill above
-        ' must stay below index 22.
+        ' The frame is 23 bytes: the zero fill above ends at index 21 and the checksum goes into
+        ' index 22.
         buf_out(22) = CrcSet(buf_out, 22)
-        lengthCommand = cmd_PARAM_RESP_
+        lengthCommand = 23
 
 
         If Not errorLinkComNotOutMsg Then
@@ -685,7 +685,7 @@ STEP1:
             End If
         End If
 
-        bodySendComndToDevice(cmd_PARAM_RESP_, 200)
+        bodySendComndToDevice(23, 200)
 
     End Sub
 

@@ -78,7 +78,7 @@ Partial Class Main
         Me.tbCtrlSelectParam.Controls.Add(Me.tpConfSys)
         Me.tbCtrlSelectParam.Controls.Add(Me.tpTime)
         Me.tbCtrlSelectParam.Controls.Add(Me.tpMonitor)
-        Me.tbCtrlSelectParam.Location = New System.Drawing.Point(cmd_PARAM_SET_, 35)
+        Me.tbCtrlSelectParam.Location = New System.Drawing.Point(24, 35)
         Me.tbCtrlSelectParam.Name = "tbCtrlSelectParam"
         Me.tbCtrlSelectParam.SelectedIndex = 0
         Me.tbCtrlSelectParam.Size = New System.Drawing.Size(1109, 543)
@@ -129,7 +129,7 @@ Partial Class Main
         Me.setNumEvent.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.setNumEvent.Enabled = False
         Me.setNumEvent.Font = New System.Drawing.Font("Times New Roman", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
-        Me.setNumEvent.Location = New System.Drawing.Point(984, cmd_CNF_DET_GET)
+        Me.setNumEvent.Location = New System.Drawing.Point(984, 68)
         Me.setNumEvent.Maximum = New Decimal(New Integer() {10000, 0, 0, 0})
         Me.setNumEvent.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.setNumEvent.MinimumSize = New System.Drawing.Size(97, 0)
@@ -143,7 +143,7 @@ Partial Class Main
         '
         Me.lbNumEvent.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lbNumEvent.AutoSize = True
-        Me.lbNumEvent.Location = New System.Drawing.Point(1003, maxTimeGetVers)
+        Me.lbNumEvent.Location = New System.Drawing.Point(1003, 100)
         Me.lbNumEvent.Name = "lbNumEvent"
         Me.lbNumEvent.Size = New System.Drawing.Size(61, 13)
         Me.lbNumEvent.TabIndex = 5
@@ -256,7 +256,7 @@ Partial Class Main
         '
         Me.chbRefreshTime.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.chbRefreshTime.AutoSize = True
-        Me.chbRefreshTime.Location = New System.Drawing.Point(96, codeSource254IsDevice)
+        Me.chbRefreshTime.Location = New System.Drawing.Point(96, 254)
         Me.chbRefreshTime.Name = "chbRefreshTime"
         Me.chbRefreshTime.Size = New System.Drawing.Size(204, 17)
         Me.chbRefreshTime.TabIndex = 8
@@ -374,7 +374,7 @@ Partial Class Main
         Me.clearWinMonitor.Location = New System.Drawing.Point(988, 297)
         Me.clearWinMonitor.Name = "clearWinMonitor"
         Me.clearWinMonitor.Size = New System.Drawing.Size(97, 38)
-        Me.clearWinMonitor.TabIndex = Msg_Sh_BREAK
+        Me.clearWinMonitor.TabIndex = 12
         Me.clearWinMonitor.Text = "Очистить окно"
         Me.clearWinMonitor.UseVisualStyleBackColor = True
         '
@@ -400,7 +400,7 @@ Partial Class Main
         Me.lbNumComPort.AutoSize = True
         Me.lbNumComPort.Location = New System.Drawing.Point(1647, 86)
         Me.lbNumComPort.Name = "lbNumComPort"
-        Me.lbNumComPort.Size = New System.Drawing.Size(maxTimeGetVers, 13)
+        Me.lbNumComPort.Size = New System.Drawing.Size(100, 13)
         Me.lbNumComPort.TabIndex = 4
         Me.lbNumComPort.Text = "Номер СОМ-порта"
         '
@@ -433,7 +433,7 @@ Partial Class Main
         Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsbExit, Me.ToolStripSeparator1, Me.tsbSetComPort, Me.tsbSetAddrDev, Me.tsbSaveInFile, Me.tsbHelpMy, Me.tsbAbout})
         Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip1.Name = "ToolStrip1"
-        Me.ToolStrip1.Size = New System.Drawing.Size(1254, cmd_116)
+        Me.ToolStrip1.Size = New System.Drawing.Size(1254, 25)
         Me.ToolStrip1.TabIndex = 7
         Me.ToolStrip1.Text = "ToolStrip1"
         '
@@ -443,14 +443,14 @@ Partial Class Main
         Me.tsbExit.Image = CType(resources.GetObject("tsbExit.Image"), System.Drawing.Image)
         Me.tsbExit.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbExit.Name = "tsbExit"
-        Me.tsbExit.Size = New System.Drawing.Size(cmd_PARAM_RESP_, 22)
+        Me.tsbExit.Size = New System.Drawing.Size(23, 22)
         Me.tsbExit.Text = "Выход"
         Me.tsbExit.ToolTipText = "Выход"
         '
         'ToolStripSeparator1
         '
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
-        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, cmd_116)
+        Me.ToolStripSeparator1.Size = New System.Drawing.Size(6, 25)
         '
         'tsbSetComPort
         '
@@ -458,7 +458,7 @@ Partial Class Main
         Me.tsbSetComPort.Image = CType(resources.GetObject("tsbSetComPort.Image"), System.Drawing.Image)
         Me.tsbSetComPort.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbSetComPort.Name = "tsbSetComPort"
-        Me.tsbSetComPort.Size = New System.Drawing.Size(cmd_PARAM_RESP_, 22)
+        Me.tsbSetComPort.Size = New System.Drawing.Size(23, 22)
         Me.tsbSetComPort.Text = "Установка СОМ-порта"
         Me.tsbSetComPort.ToolTipText = "Настройка СОМ-порта"
         '
@@ -468,7 +468,7 @@ Partial Class Main
         Me.tsbSetAddrDev.Image = CType(resources.GetObject("tsbSetAddrDev.Image"), System.Drawing.Image)
         Me.tsbSetAddrDev.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbSetAddrDev.Name = "tsbSetAddrDev"
-        Me.tsbSetAddrDev.Size = New System.Drawing.Size(cmd_PARAM_RESP_, 22)
+        Me.tsbSetAddrDev.Size = New System.Drawing.Size(23, 22)
         Me.tsbSetAddrDev.Text = "ToolStripButton5"
         Me.tsbSetAddrDev.ToolTipText = "Настройка адреса прибора"
         '
@@ -478,7 +478,7 @@ Partial Class Main
         Me.tsbSaveInFile.Image = CType(resources.GetObject("tsbSaveInFile.Image"), System.Drawing.Image)
         Me.tsbSaveInFile.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbSaveInFile.Name = "tsbSaveInFile"
-        Me.tsbSaveInFile.Size = New System.Drawing.Size(cmd_PARAM_RESP_, 22)
+        Me.tsbSaveInFile.Size = New System.Drawing.Size(23, 22)
         Me.tsbSaveInFile.Text = "Сохранить в файл"
         Me.tsbSaveInFile.ToolTipText = "Сохранить в файл содержимое окна"
         '
@@ -488,7 +488,7 @@ Partial Class Main
         Me.tsbHelpMy.Image = CType(resources.GetObject("tsbHelpMy.Image"), System.Drawing.Image)
         Me.tsbHelpMy.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbHelpMy.Name = "tsbHelpMy"
-        Me.tsbHelpMy.Size = New System.Drawing.Size(cmd_PARAM_RESP_, 22)
+        Me.tsbHelpMy.Size = New System.Drawing.Size(23, 22)
         Me.tsbHelpMy.Text = "Помощь"
         '
         'tsbAbout
@@ -497,7 +497,7 @@ Partial Class Main
         Me.tsbAbout.Image = CType(resources.GetObject("tsbAbout.Image"), System.Drawing.Image)
         Me.tsbAbout.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.tsbAbout.Name = "tsbAbout"
-        Me.tsbAbout.Size = New System.Drawing.Size(cmd_PARAM_RESP_, 22)
+        Me.tsbAbout.Size = New System.Drawing.Size(23, 22)
         Me.tsbAbout.Text = "О программе"
         Me.tsbAbout.ToolTipText = "О программе"
         '
@@ -507,7 +507,7 @@ Partial Class Main
         Me.SetNumComPort.AutoSize = True
         Me.SetNumComPort.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.SetNumComPort.Font = New System.Drawing.Font("Times New Roman", 14.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
-        Me.SetNumComPort.Location = New System.Drawing.Point(1146, backFrame)
+        Me.SetNumComPort.Location = New System.Drawing.Point(1146, 90)
         Me.SetNumComPort.MinimumSize = New System.Drawing.Size(97, 38)
         Me.SetNumComPort.Name = "SetNumComPort"
         Me.SetNumComPort.Size = New System.Drawing.Size(97, 38)
@@ -549,7 +549,7 @@ Partial Class Main
         Me.numUpSetAddrDevice2.Size = New System.Drawing.Size(97, 29)
         Me.numUpSetAddrDevice2.TabIndex = 16
         Me.numUpSetAddrDevice2.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
-        Me.numUpSetAddrDevice2.Value = New Decimal(New Integer() {Msg_NORM_RE, 0, 0, 0})
+        Me.numUpSetAddrDevice2.Value = New Decimal(New Integer() {27, 0, 0, 0})
         Me.numUpSetAddrDevice2.Visible = False
         '
         'lbSetAddrDevice
@@ -567,10 +567,10 @@ Partial Class Main
         Me.setAddrDevice.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.setAddrDevice.BackColor = System.Drawing.Color.Yellow
         Me.setAddrDevice.ForeColor = System.Drawing.Color.Red
-        Me.setAddrDevice.Location = New System.Drawing.Point(1145, codeSource252IsDevice)
+        Me.setAddrDevice.Location = New System.Drawing.Point(1145, 252)
         Me.setAddrDevice.Name = "setAddrDevice"
         Me.setAddrDevice.Size = New System.Drawing.Size(97, 38)
-        Me.setAddrDevice.TabIndex = cmd_ADDR_SET
+        Me.setAddrDevice.TabIndex = 14
         Me.setAddrDevice.Text = "Подключиться"
         Me.setAddrDevice.UseVisualStyleBackColor = False
         '
@@ -601,7 +601,7 @@ Partial Class Main
         'id_device
         '
         Me.id_device.AutoSize = True
-        Me.id_device.Location = New System.Drawing.Point(979, cmd_116)
+        Me.id_device.Location = New System.Drawing.Point(979, 25)
         Me.id_device.Name = "id_device"
         Me.id_device.Size = New System.Drawing.Size(0, 13)
         Me.id_device.TabIndex = 19

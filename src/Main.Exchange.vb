@@ -314,7 +314,7 @@ Partial Public Class Main
                                 '' наша информация - начинается с 7-го байта
 
                                 lbTimeDevice.Text = ""
-                                tIUF = CLng(buf_in(7)) + (CLng(buf_in(8)) << 8) + (CLng(buf_in(9)) << 16) + (CLng(buf_in(10)) << cmd_PARAM_SET_)
+                                tIUF = CLng(buf_in(7)) + (CLng(buf_in(8)) << 8) + (CLng(buf_in(9)) << 16) + (CLng(buf_in(10)) << 24)
                                 ''Декодируем время и обновляем локально
                                 dT = myTrueConvertUnixToEasyDate(tIUF)
                                 lbTimeDevice.Text = Format(dT, "HH:mm:ss     dd.MM.yyyy")
@@ -323,15 +323,15 @@ Partial Public Class Main
                     Case 4 ''Чтение идентификационной информации устройства
                         ToolStripStatusLabel1.Text = "Получили идентификационную информацию устройства. В том числе uID устройства: " & buf_in(8) & ":" & buf_in(7) & ":" & buf_in(6) & ":" & buf_in(5)
                         ToolStripStatusLabel1.Text = ToolStripStatusLabel1.Text & " тип прибора: " & buf_in(9) & " подтип прибора:" & buf_in(10)
-                        ToolStripStatusLabel1.Text = ToolStripStatusLabel1.Text & " Число зон прибора: " & buf_in(indexBeginCodZonInString) & " Ревизия ПО прибора:" & buf_in(Msg_Sh_BREAK)
-                        ToolStripStatusLabel1.Text = ToolStripStatusLabel1.Text & "  Версия ПО прибора: " & buf_in(13) & " Рев. верс.Пр:" & buf_in(cmd_ADDR_SET) & " " & buf_in(15)
+                        ToolStripStatusLabel1.Text = ToolStripStatusLabel1.Text & " Число зон прибора: " & buf_in(11) & " Ревизия ПО прибора:" & buf_in(12)
+                        ToolStripStatusLabel1.Text = ToolStripStatusLabel1.Text & "  Версия ПО прибора: " & buf_in(13) & " Рев. верс.Пр:" & buf_in(14) & " " & buf_in(15)
                         ''Обновляем все переменные uID, тип, подтип и число зон
                         ''инфо от 11 ноября 2014
                         ''Обновляем uID
                         uID_(0) = buf_in(5) : uID_(1) = buf_in(6) : uID_(2) = buf_in(7) : uID_(3) = buf_in(8)
-                        typeDevice = buf_in(9) : subTypeDevice = buf_in(10) : countZoneDevice = buf_in(indexBeginCodZonInString)
-                        revSoftwareDevice = buf_in(Msg_Sh_BREAK) : verSoftwareDevice = buf_in(13)
-                        revHardwareDevice = buf_in(cmd_ADDR_SET) : verHardwareDevice = buf_in(15)
+                        typeDevice = buf_in(9) : subTypeDevice = buf_in(10) : countZoneDevice = buf_in(11)
+                        revSoftwareDevice = buf_in(12) : verSoftwareDevice = buf_in(13)
+                        revHardwareDevice = buf_in(14) : verHardwareDevice = buf_in(15)
 
                     Case 1 ''Успешно выполнение
                         ToolStripStatusLabel1.Text = "«Удачное выполнение»"
@@ -363,11 +363,11 @@ Partial Public Class Main
                         ToolStripStatusLabel1.Text = "«Передача события в зоне для регистрации»"
                         If buf_in(10) = Msg_Sh_Group_ON Or buf_in(10) = Msg_Sh_Group_OFF Then
                             ''Расширение двух типов событий КДЗ и Выход в Чаты
-                            winJournEvent.Text = DecryptEventLog(buf_in(10), buf_in(indexBeginCodZonInString), buf_in(13), buf_in(Msg_Sh_BREAK), buf_in(cmd_ADDR_SET), buf_in(21), buf_in(20), buf_in(19), buf_in(22), buf_in(cmd_PARAM_RESP_), buf_in(cmd_PARAM_SET_), 0, 0, 0, 0) & winJournEvent.Text
+                            winJournEvent.Text = DecryptEventLog(buf_in(10), buf_in(11), buf_in(13), buf_in(12), buf_in(14), buf_in(21), buf_in(20), buf_in(19), buf_in(22), buf_in(23), buf_in(24), 0, 0, 0, 0) & winJournEvent.Text
                         Else
                             ''Расширение трех типов событий (включая событие водитель на смене) и расширение ЭБ
 
-                            winJournEvent.Text = DecryptEventLog(buf_in(10), buf_in(indexBeginCodZonInString), buf_in(13), buf_in(Msg_Sh_BREAK), buf_in(cmd_ADDR_SET), buf_in(17), buf_in(16), buf_in(15), buf_in(indexBeginCodSourceInString), buf_in(19), buf_in(20), 0, 0, 0, 0) & winJournEvent.Text
+                            winJournEvent.Text = DecryptEventLog(buf_in(10), buf_in(11), buf_in(13), buf_in(12), buf_in(14), buf_in(17), buf_in(16), buf_in(15), buf_in(18), buf_in(19), buf_in(20), 0, 0, 0, 0) & winJournEvent.Text
 
                         End If
 
@@ -391,9 +391,9 @@ Partial Public Class Main
 
                             Case 65
                                 Dim uNumType As Int64
-                                uNumType = CLng(buf_in(indexBeginCodZonInString)) + CLng(buf_in(Msg_Sh_BREAK)) * 256 + CLng(buf_in(13)) * 256 * 256 + CLng(buf_in(cmd_ADDR_SET)) * 256 * 256 * 256
+                                uNumType = CLng(buf_in(11)) + CLng(buf_in(12)) * 256 + CLng(buf_in(13)) * 256 * 256 + CLng(buf_in(14)) * 256 * 256 * 256
                                 If buf_in(6) = Msg_Sh_Group_ON Or buf_in(6) = Msg_Sh_Group_OFF Then
-                                    uNumType = CLng(buf_in(15)) + CLng(buf_in(16)) * 256 + CLng(buf_in(17)) * 256 * 256 + CLng(buf_in(indexBeginCodSourceInString)) * 256 * 256 * 256
+                                    uNumType = CLng(buf_in(15)) + CLng(buf_in(16)) * 256 + CLng(buf_in(17)) * 256 * 256 + CLng(buf_in(18)) * 256 * 256 * 256
                                 End If
                                 Dim uNumDate, uNumTime As DateTime
 
@@ -406,12 +406,12 @@ Partial Public Class Main
 
                                 If buf_in(6) = Msg_Sh_Group_ON Or buf_in(6) = Msg_Sh_Group_OFF Then
 
-                                    str_data = DecryptEventLog_UTC(buf_in(6), buf_in(7), buf_in(9), buf_in(8), buf_in(10), uNumTime, buf_in(indexBeginCodZonInString), buf_in(Msg_Sh_BREAK), buf_in(13), buf_in(cmd_ADDR_SET))
+                                    str_data = DecryptEventLog_UTC(buf_in(6), buf_in(7), buf_in(9), buf_in(8), buf_in(10), uNumTime, buf_in(11), buf_in(12), buf_in(13), buf_in(14))
                                 Else
                                     Try
-                                        str_data = DecryptEventLog_UTC(buf_in(6), buf_in(7), buf_in(9), buf_in(8), buf_in(10), uNumTime, buf_in(indexBeginCodZonInString), buf_in(Msg_Sh_BREAK), buf_in(13), buf_in(cmd_ADDR_SET))
+                                        str_data = DecryptEventLog_UTC(buf_in(6), buf_in(7), buf_in(9), buf_in(8), buf_in(10), uNumTime, buf_in(11), buf_in(12), buf_in(13), buf_in(14))
                                     Catch ex As Exception
-                                        str_data = DecryptEventLog_UTC(buf_in(6), buf_in(7), buf_in(9), buf_in(8), buf_in(10), uNumTime, buf_in(indexBeginCodZonInString), buf_in(Msg_Sh_BREAK), buf_in(13), buf_in(cmd_ADDR_SET))
+                                        str_data = DecryptEventLog_UTC(buf_in(6), buf_in(7), buf_in(9), buf_in(8), buf_in(10), uNumTime, buf_in(11), buf_in(12), buf_in(13), buf_in(14))
                                     End Try
 
                                 End If
@@ -458,10 +458,10 @@ Partial Public Class Main
                                 uIDOfBtnSound = buf_in(8) ' Индекс звонка управления
                                 numOwnerDetect = buf_in(9) 'Тип прибора - определяет дескриптор привязки
                                 stVersionRev = buf_in(10) 'Ревизия ПО прибора
-                                static_cnt_zone = buf_in(indexBeginCodZonInString) ' Конфигурации зон
-                                NumOfKeyTM = buf_in(Msg_Sh_BREAK) ' Количество зон в 1-м адресуемом приборе
+                                static_cnt_zone = buf_in(11) ' Конфигурации зон
+                                NumOfKeyTM = buf_in(12) ' Количество зон в 1-м адресуемом приборе
                                 nDETMax = buf_in(13) ' Количество адресуемых приборов в системе
-                                nREMMax = buf_in(cmd_ADDR_SET) ' Количество пультов управления в системе
+                                nREMMax = buf_in(14) ' Количество пультов управления в системе
                                 ID_Key_TM = buf_in(15) '  Код пульта управления
                                 ''Числа: 00 - 1 зона на прибор (Вектор), 01 - 4 зона на прибор (Мираж),
                                 ''02 - 2-е зоны на прибор (Вектор-М).
@@ -500,12 +500,12 @@ Partial Public Class Main
                                 ''которое находится в вкладке конфигурации
                                 Try
                                     winConfSyst.AppendText(convPacketDataBrlOrKeyTMToStr(buf_in(6), buf_in(7), buf_in(8), buf_in(9), _
-                                                    buf_in(10), buf_in(indexBeginCodZonInString), buf_in(Msg_Sh_BREAK), buf_in(13), _
-                                                buf_in(cmd_ADDR_SET), buf_in(15)))
+                                                    buf_in(10), buf_in(11), buf_in(12), buf_in(13), _
+                                                buf_in(14), buf_in(15)))
                                 Catch ex As Exception
                                     Try
                                         winConfSyst.AppendText(convPacketDataBrlOrKeyTMToStr(buf_in(6), buf_in(7), buf_in(8), buf_in(9), _
-                                                                                             buf_in(10), buf_in(indexBeginCodZonInString), buf_in(Msg_Sh_BREAK), buf_in(13), _
+                                                                                             buf_in(10), buf_in(11), buf_in(12), buf_in(13), _
                                                                                              0, 0))
                                     Catch ex2 As Exception
                                         winConfSyst.AppendText(" --------------------------------------------------------------------------------------------------- ")
@@ -621,7 +621,7 @@ Partial Public Class Main
                 ''Тут мы считаем за цикл число циклов покуда мы опрашиваем приборы
                 If isLostTransfer Then
                     countIsLostTransfer = countIsLostTransfer + 1
-                    If countIsLostTransfer = typeDevVector115_Or_116 Then
+                    If countIsLostTransfer = 50 Then
                         countIsLostTransfer = 0
                     End If
                 End If
