@@ -87,7 +87,7 @@ Partial Public Class Main
         buf_out(1) = aDDR
         buf_out(2) = (64 Or (fieldStatusNumb(0) And 15))
         buf_out(3) = 3
-        buf_out(4) = 22
+        buf_out(4) = cmd_PARAM_GET_
         buf_out(5) = 1
         buf_out(6) = 0
         buf_out(7) = CrcSet(buf_out, 7)

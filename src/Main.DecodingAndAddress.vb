@@ -234,7 +234,7 @@ Partial Public Class Main
         ' The event codes listed here carry no specific value in the table, so any received
         ' value is replaced by 0 before the lookup.
         Select Case eventCode
-            Case 5, 6, 7, 8, 12, 20, 22
+            Case Msg_Sh_ATTENTION, Msg_Sh_FIRE, Msg_Sh_ALERT, Msg_Sh_ALERT_RESET, Msg_Sh_BREAK, Msg_Program_Is, Msg_START
                 specific = 0
         End Select
 
@@ -249,7 +249,7 @@ Partial Public Class Main
                 s2 = " зоны "
 
                 Select Case tableClarificEventCode(k, 0) 'при некоторых кодах событий недостающая часть события не выводится
-                    Case 22, 20, Msg_INVALID, Msg_NORM_RE, 8
+                    Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET
                         ' For these codes the zone word and the source fields are replaced by
                         ' tabs, and only the trimmed event name is printed.
                         s2 = vbTab
@@ -259,10 +259,10 @@ Partial Public Class Main
 
                 '------- Расшифровка источника события -------
 
-                If tableClarificEventCode(k, 0) <> 22 And tableClarificEventCode(k, 0) <> 20 And tableClarificEventCode(k, 0) <> Msg_INVALID And tableClarificEventCode(k, 0) <> Msg_NORM_RE And tableClarificEventCode(k, 0) <> 8 And tableClarificEventCode(k, 0) <> 7 Then
+                If tableClarificEventCode(k, 0) <> Msg_START And tableClarificEventCode(k, 0) <> Msg_Program_Is And tableClarificEventCode(k, 0) <> Msg_INVALID And tableClarificEventCode(k, 0) <> Msg_NORM_RE And tableClarificEventCode(k, 0) <> Msg_Sh_ALERT_RESET And tableClarificEventCode(k, 0) <> Msg_Sh_ALERT Then
                     srcName = GetNameSourceDevOfCodeSourceDev(sourceCode) '------ Наименование источника (устройства) по коду устройства -------
                     '------ Номер устройства/номер неназначенного устройства -------
-                    If sourceCode = codeSource252IsDevice Or sourceCode = codeSource254IsDevice And eventCode = 7 Then
+                    If sourceCode = codeSource252IsDevice Or sourceCode = codeSource254IsDevice And eventCode = Msg_Sh_ALERT Then
                         srcNum = ""
                     Else
                         srcNum = sourceNumber
@@ -278,17 +278,17 @@ Partial Public Class Main
                 '------------ ФОРМИРОВАНИЯ СТРОКИ РАСШИФРОВКИ СОБЫТИЯ ---------------
 
                 Select Case eventCode
-                    Case 22, 20, Msg_INVALID, Msg_NORM_RE, 8  'при некоторых кодах событий не выводится недостающая часть события
+                    Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET  'при некоторых кодах событий не выводится недостающая часть события
                         ret = ret & Trim(s1)
-                    Case 7, 6, Msg_Sh_BREAK, 5 'Отсутствует параметр specific 
+                    Case Msg_Sh_ALERT, Msg_Sh_FIRE, Msg_Sh_BREAK, Msg_Sh_ATTENTION 'Отсутствует параметр specific 
                         ret = ret & s1 & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " "
-                    Case 1, 2
+                    Case Msg_Sh_ON, Msg_Sh_OFF
                         If specific = 0 Then
                             ret = ret & s1 & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " "
                         Else
                             ret = ret & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
                         End If
-                    Case 4, Msg_Sh_INVALID_F
+                    Case Msg_Sh_INVALID, Msg_Sh_INVALID_F
                         ' With specific 6 or 7, the source name and number are left out of the
                         ' line.
                         If specific = 6 Or specific = 7 Then
@@ -296,7 +296,7 @@ Partial Public Class Main
                         Else
                             ret = ret & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
                         End If
-                    Case 229, 231, 3
+                    Case Msg_Sh_NORM, Msg_Sh_NORM_F, Msg_Sh_ALARM
                         ret = ret & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
                     Case Msg_Sh_Group_ON, Msg_Sh_Group_OFF
                         ret = ret & s1 & " " & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
@@ -437,7 +437,7 @@ Partial Public Class Main
 
         '----- Если пакет неправильный или содержит нулевой id прибора ------
 
-        If (buf_in(4) <> 4) Or (uID_(0) = 0 And uID_(1) = 0 And uID_(2) = 0 And uID_(3) = 0) Then
+        If (buf_in(4) <> cmd_IDENT_RESP) Or (uID_(0) = 0 And uID_(1) = 0 And uID_(2) = 0 And uID_(3) = 0) Then
             MsgBox("Внимание! Прибор не был переведен в режим задания адреса. Выполните это согласно ""Помощи"" и повторите действия. ", MsgBoxStyle.Critical, "")
             Exit Sub
         End If
@@ -531,7 +531,7 @@ Partial Public Class Main
         buf_out(2) = 0 Or (&HF And fieldStatusNumb(0))
         ' The data length covers bytes 4 and 5.
         buf_out(3) = 2 'длина данных
-        buf_out(4) = 3 'Код команды запроса идентификационной информации
+        buf_out(4) = cmd_IDENT_GET 'Код команды запроса идентификационной информации
         buf_out(5) = 0
         buf_out(6) = CrcSet(buf_out, 6)
         lengthCommand = 7

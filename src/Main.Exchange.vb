@@ -294,11 +294,11 @@ Partial Public Class Main
                         ''=============================================================
                         flagNoBlockEmptyComand = False
 
-                    Case 10 ''Чтение пустого кадра - по приему запускаем таймер
+                    Case CMD_FSTATUS_RESP ''Чтение пустого кадра - по приему запускаем таймер
                         Call SendEmptyPacket()
                         flagNoBlockEmptyComand = False
 
-                    Case 23 '' Параметрическая запись.
+                    Case cmd_PARAM_RESP_ '' Параметрическая запись.
                         ''Компонент 0 старший байт, 1-й - код, 2-й вид, 3-й, 4-й и 5-й -
                         ''указатель даты-времени в секундах от 01.01.1970 (формат UNIX time), а потом достаем его по-подробней
                         ''Получим его младший байт
@@ -320,7 +320,7 @@ Partial Public Class Main
                                 lbTimeDevice.Text = Format(dT, "HH:mm:ss     dd.MM.yyyy")
                         End Select
 
-                    Case 4 ''Чтение идентификационной информации устройства
+                    Case cmd_IDENT_RESP ''Чтение идентификационной информации устройства
                         ToolStripStatusLabel1.Text = "Получили идентификационную информацию устройства. В том числе uID устройства: " & buf_in(8) & ":" & buf_in(7) & ":" & buf_in(6) & ":" & buf_in(5)
                         ToolStripStatusLabel1.Text = ToolStripStatusLabel1.Text & " тип прибора: " & buf_in(9) & " подтип прибора:" & buf_in(10)
                         ToolStripStatusLabel1.Text = ToolStripStatusLabel1.Text & " Число зон прибора: " & buf_in(11) & " Ревизия ПО прибора:" & buf_in(12)
@@ -333,7 +333,7 @@ Partial Public Class Main
                         revSoftwareDevice = buf_in(12) : verSoftwareDevice = buf_in(13)
                         revHardwareDevice = buf_in(14) : verHardwareDevice = buf_in(15)
 
-                    Case 1 ''Успешно выполнение
+                    Case cmd_OK ''Успешно выполнение
                         ToolStripStatusLabel1.Text = "«Удачное выполнение»"
                         If buf_in(5) = cmd_ADDR_SET Then
                             ToolStripStatusLabel1.Text = "«Удачное выполнение»: прибор успешно установил новый адрес прибора = " & buf_in(6)
@@ -348,7 +348,7 @@ Partial Public Class Main
                             ToolStripStatusLabel1.Text = "«Удачное выполнение»: прибор успешно сменил формат записей журнала событий (передовать события с датой-временем)"
                         End If
 
-                        If buf_in(6) = 64 Then
+                        If buf_in(6) = cmd_JOURN_GET Then
                             ToolStripStatusLabel1.Text = "«Удачное выполнение»: прибор успешно принял запрос ЖС"
                         End If
                         '' Если прибор-вектор получил достоверно команду на удаление
@@ -371,25 +371,25 @@ Partial Public Class Main
 
                         End If
 
-                    Case 2 '2 - ошибка выполнения
+                    Case cmd_ERROR '2 - ошибка выполнения
                         ToolStripStatusLabel1.Text = "«Ошибка выполнения» "
                         If buf_in(5) = cmd_ADDR_SET Then
                             ToolStripStatusLabel1.Text = "«Ошибка выполнения». Прибор не смог установить новый адрес прибора = " & buf_in(6)
                         End If
 
-                    Case 64
+                    Case cmd_JOURN_GET
                         winJournEvent.Clear()
                         flagNoBlockEmptyComand = True
                         Call SendEmptyPacket()
 
-                    Case 25
+                    Case cmd_116
 
                         '' Принятый пакет ответ с конфигурацией: Нам достаточно
                         ''только обновить лог-окно
                         Dim str_data As String = ""
                         Select Case buf_in(5)
 
-                            Case 65
+                            Case cmd_JOURN_RESP
                                 Dim uNumType As Int64
                                 uNumType = CLng(buf_in(11)) + CLng(buf_in(12)) * 256 + CLng(buf_in(13)) * 256 * 256 + CLng(buf_in(14)) * 256 * 256 * 256
                                 If buf_in(6) = Msg_Sh_Group_ON Or buf_in(6) = Msg_Sh_Group_OFF Then
@@ -442,7 +442,7 @@ Partial Public Class Main
                                 simaphorForEmptyDataPacket = True
                                 Call SendEmptyPacket()
 
-                            Case 67
+                            Case cmd_CNF_DEV_RESP
                                 flagNoBlockEmptyComand = True
                                 winConfSyst.Clear()
                                 ToolStripStatusLabel1.Text = "Получена конфигурация прибора."
@@ -481,7 +481,7 @@ Partial Public Class Main
                                     getConfSys.Enabled = True
                                 End If
 
-                            Case 69
+                            Case cmd_CNF_DET_RESP
                                 '' Обновляем окно конфигурации прибора,
                                 ''которое находится в вкладке конфигурации
                                 winConfSyst.AppendText(convPacketDataIzvOPovBtnToStr(buf_in(6), buf_in(7), buf_in(8)))
@@ -494,7 +494,7 @@ Partial Public Class Main
                                     getConfSys.Enabled = True
                                 End If
 
-                            Case 71
+                            Case cmd_CNF_REM_RESP
 
                                 ''Обновляем окно конфигурации прибора,
                                 ''которое находится в вкладке конфигурации
@@ -567,13 +567,13 @@ Partial Public Class Main
                         Call SendEmptyPacket()
                     ElseIf buf_out.Length > 5 Then
                         Select Case buf_out(5)
-                            Case 64 ''64 Чтение состояния зоны
+                            Case cmd_JOURN_GET ''64 Чтение состояния зоны
                                 RepeatCommandDev()
-                            Case 66 ''66 Чтерение состояния зоны ТМ
+                            Case cmd_CNF_DEV_GET ''66 Чтерение состояния зоны ТМ
                                 RepeatCommandDev()
-                            Case 68 ''68 Чтерение id ТМ
+                            Case cmd_CNF_DET_GET ''68 Чтерение id ТМ
                                 RepeatCommandDev()
-                            Case 70 '' 70
+                            Case cmd_CNF_REM_GET '' 70
                                 RepeatCommandDev()
                         End Select
 
@@ -596,7 +596,7 @@ Partial Public Class Main
                     ''которые содержат или нужны для передачи в виде активных команд
                     datTyp = buf_in(5)
                     Select Case datTyp
-                        Case 67, 69, 71
+                        Case cmd_CNF_DEV_RESP, cmd_CNF_DET_RESP, cmd_CNF_REM_RESP
                             If nDET_ < nDETMax Then
                                 nDET_ = nDET_ + 1
                                 Call BodyGETPacketDataDetectSirenBtn(nDET_)
@@ -726,7 +726,7 @@ Partial Public Class Main
         buf_out(2) = 64 Or (fieldStatusNumb(0) And 15)
         buf_out(3) = 4
         buf_out(4) = cmd_116
-        buf_out(5) = 64
+        buf_out(5) = cmd_JOURN_GET
         '' Добавили правило - сперва читаем номер нужного события.
         '' Если выбрано чтение всего журнала - то запрашиваем последовательно
         If chbJrnEventAll.Checked Then

@@ -65,7 +65,7 @@ Partial Public Class Main
         DecryptEventLog_UTC += vbTab
 
         Select Case eventCode
-            Case 5, 6, 7, 8, 12, 20, 22
+            Case Msg_Sh_ATTENTION, Msg_Sh_FIRE, Msg_Sh_ALERT, Msg_Sh_ALERT_RESET, Msg_Sh_BREAK, Msg_Program_Is, Msg_START
                 specific = 0
         End Select
 
@@ -82,25 +82,25 @@ Partial Public Class Main
 
                 ' разделитель       
                 Select Case tableClarificEventCode(i, 0)
-                    Case 22, 20, Msg_INVALID, Msg_NORM_RE, 8
+                    Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET
                         tmpZon = vbTab
                         tmpTypeZone = vbTab
                         tmpNumb = vbTab
                 End Select
 
                 'источник == код исполнительного устройства
-                If tableClarificEventCode(i, 0) <> 22 _
-                And tableClarificEventCode(i, 0) <> 20 _
-                And tableClarificEventCode(i, 0) <> 26 _
-                And tableClarificEventCode(i, 0) <> 27 _
-                And tableClarificEventCode(i, 0) <> 8 _
+                If tableClarificEventCode(i, 0) <> Msg_START _
+                And tableClarificEventCode(i, 0) <> Msg_Program_Is _
+                And tableClarificEventCode(i, 0) <> Msg_INVALID _
+                And tableClarificEventCode(i, 0) <> Msg_NORM_RE _
+                And tableClarificEventCode(i, 0) <> Msg_Sh_ALERT_RESET _
                 Then
 
                     'расшифровка кода устройства
                     tmpTypeZone = GetNameSourceDevOfCodeSourceDev(sourceCode)
 
                     If sourceCode = codeSource252IsDevice _
-                    Or (sourceCode = codeSource254IsDevice And eventCode = 7) Then
+                    Or (sourceCode = codeSource254IsDevice And eventCode = Msg_Sh_ALERT) Then
                         tmpNumb = ""
                     Else
                         tmpNumb = sourceNumber
@@ -120,19 +120,19 @@ Partial Public Class Main
 
 
                 Select Case eventCode
-                    Case 22, 20, Msg_INVALID, Msg_NORM_RE, 8
+                    Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET
 
                         DecryptEventLog_UTC += Trim(strFinish)
 
-                    Case 6, 12, 5 ' [Otkluchena obwaya bl-ka po cikly.]
+                    Case Msg_Sh_FIRE, Msg_Sh_BREAK, Msg_Sh_ATTENTION ' [Otkluchena obwaya bl-ka po cikly.]
                         DecryptEventLog_UTC += strFinish & " " & change_17On_Alerts(numSection_Zone) & _
                                                       "  " & tmpTypeZone & " " & tmpNumb & " "
 
-                    Case 7 ' [Otkluchena obwaya bl-ka Bo vremya ALARM]
+                    Case Msg_Sh_ALERT ' [Otkluchena obwaya bl-ka Bo vremya ALARM]
                         DecryptEventLog_UTC += strFinish & " " & change_17On_Alerts(numSection_Zone) & _
                                                       "  " & tmpTypeZone & " " & tmpNumb
 
-                    Case 1, 2
+                    Case Msg_Sh_ON, Msg_Sh_OFF
                         If specific = 0 Then
                             DecryptEventLog_UTC += strFinish & " " & change_17On_Alerts(numSection_Zone) & _
                                                           "  " & tmpTypeZone & " " & tmpNumb & " "
@@ -142,7 +142,7 @@ Partial Public Class Main
                                                         tableClarificEventCode(i, 4)
                         End If
 
-                    Case 4, Msg_Sh_INVALID_F ' 'Neisprav(Fault) ' Обрыв
+                    Case Msg_Sh_INVALID, Msg_Sh_INVALID_F ' 'Neisprav(Fault) ' Обрыв
                         If specific = 6 Or specific = 7 Then  ' ПРИБОР(ы)      
                             DecryptEventLog_UTC += tableClarificEventCode(i, 3) & " " & change_17On_Alerts(numSection_Zone) & _
                                                           " " & tableClarificEventCode(i, 4)
@@ -152,7 +152,7 @@ Partial Public Class Main
                                                           tableClarificEventCode(i, 4)
                         End If
 
-                    Case 229, 231, 3
+                    Case Msg_Sh_NORM, Msg_Sh_NORM_F, Msg_Sh_ALARM
                         DecryptEventLog_UTC += tableClarificEventCode(i, 3) & " " & change_17On_Alerts(numSection_Zone) & _
                                                       "  " & tmpTypeZone & " " & tmpNumb & " " & _
                                                       tableClarificEventCode(i, 4)
@@ -396,7 +396,7 @@ find_event:
         buf_out(1) = aDDR      ' Здесь адрес прибора который придет из него читать настройки 
         buf_out(2) = &H40 Or (fieldStatusNumb(0) And &HF)
         buf_out(3) = &H1
-        buf_out(4) = &H9
+        buf_out(4) = CMD_FSTATUS_GET
         buf_out(5) = CrcSet(buf_out, 5)
         lengthCommand = 6
 
