@@ -150,7 +150,7 @@ Partial Public Class Main
     Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAbout.Click
 
         Dim fAbout_ As New fAbout
-        tbCtrlSelectParam.TabPages(1).Enabled = False
+        tbCtrlSelectParam.TabPages(tabePageConfDev).Enabled = False
         fAbout_.ShowDialog()
 
     End Sub
@@ -163,11 +163,11 @@ Partial Public Class Main
         ' Tab indexes 0, 1 and 3 map to the journal, configuration and monitor windows. Other tabs
         ' get only a default file name.
         Select Case tbCtrlSelectParam.SelectedIndex
-            Case 0
+            Case tabePageInpJou
                 SaveFileDialog1.FileName = "saveJrnEvnt.rtf"
-            Case 1
+            Case tabePageConfDev
                 SaveFileDialog1.FileName = "saveConfDevice.rtf"
-            Case 3
+            Case tabePageMonitor
                 SaveFileDialog1.FileName = "saveMonitor.rtf"
             Case Else
                 SaveFileDialog1.FileName = "saveResult.rtf"
@@ -183,12 +183,12 @@ Partial Public Class Main
         If SaveFileDialog1.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
 
         Select Case tbCtrlSelectParam.SelectedIndex
-            Case 0
+            Case tabePageInpJou
                 ' RichTextBox.SaveFile with only a path writes RTF, whatever extension is chosen.
                 winJournEvent.SaveFile(SaveFileDialog1.FileName)
-            Case 1
+            Case tabePageConfDev
                 winConfSyst.SaveFile(SaveFileDialog1.FileName)
-            Case 3
+            Case tabePageMonitor
                 winMonitor.SaveFile(SaveFileDialog1.FileName)
         End Select
 
@@ -240,9 +240,9 @@ Partial Public Class Main
 
         Select Case tbCtrlSelectParam.SelectedIndex
 
-            Case 0
+            Case tabePageInpJou
                 tbCtrlSelectParam.SelectTab(tpJrnEvnt.Name)
-                tbCtrlSelectParam.SelectTab(0)
+                tbCtrlSelectParam.SelectTab(tabePageInpJou)
 
                 ' An empty window reports 0 rather than 0 minus deltaStrScr.
                 If winJournEvent.Lines.Length = 0 Then
@@ -251,11 +251,11 @@ Partial Public Class Main
                     ToolStripStatusLabel1.Text = "Журнал событий: " & CStr(winJournEvent.Lines.Length - deltaStrScr) & " событий в журнале."
                 End If
 
-            Case 1
+            Case tabePageConfDev
 
                 ToolStripStatusLabel1.Text = "Запрос конфигурации прибора."
 
-            Case 2
+            Case tabePageTimeDate
 
                 exitTimer2 = False
 
@@ -263,7 +263,7 @@ Partial Public Class Main
                 Timer2.Enabled = True
                 ToolStripStatusLabel1.Text = "Запрос и установка времени прибора."
 
-            Case 3
+            Case tabePageMonitor
 
                 BodyOnMonitor_Click()
 

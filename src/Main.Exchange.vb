@@ -189,13 +189,13 @@ Partial Public Class Main
     ''' </summary>
     Private Sub DefaultInterface()
         Select Case tbCtrlSelectParam.SelectedIndex
-            Case 0
+            Case tabePageInpJou
                 tbCtrlSelectParam.Enabled = True
-            Case 1
+            Case tabePageConfDev
                 '' Установочные параметры
-            Case 2
+            Case tabePageTimeDate
                 '' Расширенные параметры
-            Case 3
+            Case tabePageMonitor
                 '' В режиме мониторинга
                 inpStat = 0
             Case Else
@@ -221,7 +221,7 @@ Partial Public Class Main
             Call periodPing(1000)
             ''Делаем завершение таймера - ну таймер может и работать еще, только если мы
             ''не будем принимать - то и не страшно, только часики отсчитывают...
-            If tbCtrlSelectParam.SelectedIndex = 2 Then
+            If tbCtrlSelectParam.SelectedIndex = tabePageTimeDate Then
                 ''Делаем вывод даты и времени в данной вкладке:
                 CurrentTimeDate()
             End If
@@ -416,7 +416,7 @@ Partial Public Class Main
 
                                 End If
 
-                                If tbCtrlSelectParam.SelectedIndex = 3 Then
+                                If tbCtrlSelectParam.SelectedIndex = tabePageMonitor Then
                                     winMonitor.Text = str_data & winMonitor.Text
                                     If InStr(str_data, "Прибор выключен") Or (buf_in(6) = Msg_INVALID And (buf_in(10) = 1)) Then
                                         MsgBox("Внимание! Пониженное питание прибора. Прибор выключен. Нажатие кнопки 'ОК' - выход из программы.", MsgBoxStyle.Critical, "Внимание!")
@@ -432,7 +432,7 @@ Partial Public Class Main
                                 deltaStrScr = 0
                                 If winJournEvent.Lines.Length > 1 Then deltaStrScr = 1
 
-                                If tbCtrlSelectParam.SelectedIndex = 3 Then
+                                If tbCtrlSelectParam.SelectedIndex = tabePageMonitor Then
                                     ToolStripStatusLabel1.Text = "Мониторинг событий прибора: " & winMonitor.Lines.Length - deltaStrScr & " событий принято."
                                 Else
                                     ToolStripStatusLabel1.Text = "Журнал событий: " & winJournEvent.Lines.Length - deltaStrScr & " событий в журнале."
@@ -549,7 +549,7 @@ Partial Public Class Main
 
                 '' Выводим время с компьютера, если мы находимся в ручном (расширенном) режиме
                 '' программного обеспечения
-                If tbCtrlSelectParam.SelectedIndex = 2 Then CurrentTimeDate()
+                If tbCtrlSelectParam.SelectedIndex = tabePageTimeDate Then CurrentTimeDate()
 
                 Timer2.Enabled = True
 
@@ -557,13 +557,13 @@ Partial Public Class Main
 
                 '' Выводим время с компьютера, если мы находимся в ручном (расширенном) режиме
                 '' программного обеспечения
-                If tbCtrlSelectParam.SelectedIndex = 2 Then CurrentTimeDate()
+                If tbCtrlSelectParam.SelectedIndex = tabePageTimeDate Then CurrentTimeDate()
 
                 ''Делаем условия для активности нулевых кадров
                 countTickPC_NoTrans = countTickPC_NoTrans + 1
                 ''===================================================================
                 If countTickPC_NoTrans >= 10 Then
-                    If ((flagNoBlockEmptyComand = True And buf_out(3) = 0) Or tbCtrlSelectParam.SelectedIndex = 3 Or (tbCtrlSelectParam.SelectedIndex = -1 And getJournEvent.Enabled = False)) Then
+                    If ((flagNoBlockEmptyComand = True And buf_out(3) = 0) Or tbCtrlSelectParam.SelectedIndex = tabePageMonitor Or (tbCtrlSelectParam.SelectedIndex = -1 And getJournEvent.Enabled = False)) Then
                         Call SendEmptyPacket()
                     ElseIf buf_out.Length > 5 Then
                         Select Case buf_out(5)
@@ -652,7 +652,7 @@ Partial Public Class Main
         nCountFreqPingInSec = CInt(freqPingInSec / Timer2.Interval)
         If (countTickPCforTime / nCountFreqPingInSec) >= 1 Then
             countTickPCforTime = 0
-            If tbCtrlSelectParam.SelectedIndex = 2 Then CurrentTimeDate()
+            If tbCtrlSelectParam.SelectedIndex = tabePageTimeDate Then CurrentTimeDate()
             Call SendEmptyPacket()
         End If
     End Sub
