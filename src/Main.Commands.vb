@@ -129,7 +129,7 @@ Partial Public Class Main
         End Try
 
     End Sub
-    Private Sub ToolStripButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbExit.Click
+    Private Sub tsbExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbExit.Click
 
         ' End stops the process at once without FormClosing events, so any cleanup has to run
         ' before it.
@@ -137,17 +137,17 @@ Partial Public Class Main
         End
 
     End Sub
-    Private Sub ToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSaveInFile.Click
+    Private Sub tsbSaveInFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSaveInFile.Click
 
         saveWindowInFile()
 
     End Sub
-    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSetComPort.Click
+    Private Sub tsbSetComPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSetComPort.Click
 
         bodySetNumComPort()
 
     End Sub
-    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAbout.Click
+    Private Sub tsbAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbAbout.Click
 
         Dim fAbout_ As New fAbout
         tbCtrlSelectParam.TabPages(tabePageConfDev).Enabled = False

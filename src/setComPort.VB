@@ -3,11 +3,11 @@ Imports System.Text
 
 Public Class setComPort
 
-    Private Sub cancelExtraParmDev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancellbComPort.Click
+    Private Sub cancellbComPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cancellbComPort.Click
         Me.Close()
     End Sub
 
-    Private Sub okExtraParmDev_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles okComPort.Click
+    Private Sub okComPort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles okComPort.Click
 
         Dim fs As StreamWriter
         Dim pathComPort As String = ""

@@ -33,7 +33,7 @@ Public Class setNumAddr
         Me.Close()
     End Sub
 
-    Private Sub setComPort_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub setNumAddr_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Trim(Main.numUpSetAddrDevice.Text).Length = 0 Then
             numAddrDev.Value = 19
         Else
