@@ -341,52 +341,52 @@ Partial Public Class Main
 
         exitTimer2 = False
 
-        strDate_ = (newDateTimePicker.Value).ToString
+        strDate_ = newDateTimePicker.Value.ToString
 
 
-        Dim mon_ As Byte
-        Dim min_ As Byte
-        Dim day_ As Byte
         Dim hour_ As Byte
+        Dim month_ As Byte
+        Dim day_ As Byte
+        Dim minute_ As Byte
         Dim sec_ As Byte
-        Dim God_ As UInt16
-        Dim asd_ As Byte
-        Dim oksDate As DateTime
+        Dim year_ As UInt16
+        Dim len_ As Byte
+        Dim date1970 As DateTime
         Dim curDate_ As DateTime
 
         ' The fixed character positions assume the current culture prints the value as dd.MM.yyyy
         ' followed by HH:mm:ss. The last three two-digit groups are the time of day, and positions
         ' 0-1, 3-4 and 6-9 are the date.
-        asd_ = strDate_.Length
+        len_ = strDate_.Length
         'Год
-        God_ = strDate_(6) & strDate_(7) & strDate_(8) & strDate_(9)
+        year_ = strDate_(6) & strDate_(7) & strDate_(8) & strDate_(9)
         'Месяц
-        min_ = strDate_(3) & strDate_(4)
+        month_ = strDate_(3) & strDate_(4)
         'День
         day_ = strDate_(0) & strDate_(1)
         'Часы
-        mon_ = strDate_(asd_ - 8) & strDate_(asd_ - 7)
+        hour_ = strDate_(len_ - 8) & strDate_(len_ - 7)
         'Минуты 
-        hour_ = strDate_(asd_ - 5) & strDate_(asd_ - 4)
+        minute_ = strDate_(len_ - 5) & strDate_(len_ - 4)
         'Секунды
-        sec_ = strDate_(asd_ - 2) & strDate_(asd_ - 1)
+        sec_ = strDate_(len_ - 2) & strDate_(len_ - 1)
 
-        oksDate = Nothing
+        date1970 = Nothing
         curDate_ = Nothing
         ' The pieces are joined as time then d/M/yyyy and parsed again by CDate, so this parse
         ' also depends on the current culture.
         curDate_ = CDate( _
-                            mon_.ToString & ":" & _
                             hour_.ToString & ":" & _
+                            minute_.ToString & ":" & _
                             sec_.ToString & " " & _
                             day_.ToString & "/" & _
-                            min_.ToString & "/" & _
-                            God_.ToString _
+                            month_.ToString & "/" & _
+                            year_.ToString _
                     )
-        oksDate = CDate("01.01.1970")
+        date1970 = CDate("01.01.1970")
         ' Both values are local times and no time-zone shift is applied, so the panel receives
         ' local wall-clock seconds since 01.01.1970.
-        unixTime_ = DateDiff(DateInterval.Second, oksDate, curDate_)
+        unixTime_ = DateDiff(DateInterval.Second, date1970, curDate_)
 
         bodyConfRTC(unixTime_)
 
@@ -403,27 +403,27 @@ Partial Public Class Main
         curDateTime = CDate(lbTimeDevice_Now.Text)
         strDate_ = curDateTime.ToString
 
-        Dim mon_ As Byte
-        Dim min_ As Byte
-        Dim day_ As Byte
         Dim hour_ As Byte
+        Dim month_ As Byte
+        Dim day_ As Byte
+        Dim minute_ As Byte
         Dim sec_ As Byte
-        Dim God_ As UInt16
-        Dim asd_ As Byte
+        Dim year_ As UInt16
+        Dim len_ As Byte
 
-        asd_ = strDate_.Length
+        len_ = strDate_.Length
         'Год
-        God_ = strDate_(6) & strDate_(7) & strDate_(8) & strDate_(9)
+        year_ = strDate_(6) & strDate_(7) & strDate_(8) & strDate_(9)
         'Месяц
-        min_ = strDate_(3) & strDate_(4)
+        month_ = strDate_(3) & strDate_(4)
         'День
         day_ = strDate_(0) & strDate_(1)
         'Часы
-        mon_ = strDate_(asd_ - 8) & strDate_(asd_ - 7)
+        hour_ = strDate_(len_ - 8) & strDate_(len_ - 7)
         'Минуты 
-        hour_ = strDate_(asd_ - 5) & strDate_(asd_ - 4)
+        minute_ = strDate_(len_ - 5) & strDate_(len_ - 4)
         'Секунды
-        sec_ = strDate_(asd_ - 2) & strDate_(asd_ - 1)
+        sec_ = strDate_(len_ - 2) & strDate_(len_ - 1)
 
         unixTime_ = DateDiff(DateInterval.Second, #10/8/2106#, curDateTime)
         If (unixTime_ > 0) Then
@@ -435,15 +435,15 @@ Partial Public Class Main
             curDateTime = #1/1/1970#
         End If
 
-        Dim oksDate As DateTime
+        Dim date1970 As DateTime
         Dim curDate_ As DateTime
 
-        oksDate = Nothing
+        date1970 = Nothing
         curDate_ = Nothing
         curDate_ = CDate(strDate_)
-        oksDate = CDate("01.01.1970")
+        date1970 = CDate("01.01.1970")
 
-        unixTime_ = DateDiff(DateInterval.Second, oksDate, curDate_)
+        unixTime_ = DateDiff(DateInterval.Second, date1970, curDate_)
 
         bodyConfRTC(unixTime_)
     End Sub
