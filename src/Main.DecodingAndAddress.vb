@@ -148,14 +148,14 @@ Partial Public Class Main
 
         Dim ret As String = ""
         Dim h, m, S As String 'часы, минуты, секунды
-        Dim s1, s2 As String
-        s1 = ""
-        s2 = ""
-        Dim s3 As String 'день
+        Dim eventName, zoneWord As String
+        eventName = ""
+        zoneWord = ""
+        Dim dayStr As String 'день
         Dim srcName As String = "" 'наименование источника
         Dim srcNum As String = "" 'номер источника
-        Dim s5 As String 'месяц
-        Dim s6 As String = "" 'год
+        Dim monthStr As String 'месяц
+        Dim yearStr As String = "" 'год
         Dim k As Integer
         Dim ih, im, iRest, iTab As Integer 'величины отступов и счетчики
 
@@ -181,14 +181,14 @@ Partial Public Class Main
         ' aligned.
         If typeOutJM = 1 Then
             '------------ Тип А (без даты и времени) -----------
-            h = "" : m = "" : S = "" : s3 = "" : s5 = "" : ret = ret & vbTab & vbTab & vbTab
+            h = "" : m = "" : S = "" : dayStr = "" : monthStr = "" : ret = ret & vbTab & vbTab & vbTab
             '----------- Тип Б (с датой и временем) -------------
         Else
             h = "00"
             m = "00"
             S = "00"
-            s3 = "00"
-            s5 = "00"
+            dayStr = "00"
+            monthStr = "00"
 
             ' The hour carries a leading space. For example, 5 gives " 05" and 14 gives " 14".
             If hours < 10 Then
@@ -210,23 +210,23 @@ Partial Public Class Main
             End If
 
             If day < 10 Then
-                s3 = "0" & day.ToString
+                dayStr = "0" & day.ToString
             Else
-                s3 = day.ToString
+                dayStr = day.ToString
             End If
 
             If month < 10 Then
-                s5 = "0" & month.ToString
+                monthStr = "0" & month.ToString
             Else
-                s5 = month.ToString
+                monthStr = month.ToString
             End If
 
-            If year.ToString.Length = 0 Then s6 = "200" & year.ToString
-            If year.ToString.Length = 1 Then s6 = "200" & year.ToString
-            If year.ToString.Length = 2 Then s6 = "20" & year.ToString
-            If year.ToString.Length > 2 Then s6 = year.ToString
+            If year.ToString.Length = 0 Then yearStr = "200" & year.ToString
+            If year.ToString.Length = 1 Then yearStr = "200" & year.ToString
+            If year.ToString.Length = 2 Then yearStr = "20" & year.ToString
+            If year.ToString.Length > 2 Then yearStr = year.ToString
 
-            ret = ret & h & ":" & m & ":" & S & "   " & s3 & "." & s5 & "." & s6 & vbTab
+            ret = ret & h & ":" & m & ":" & S & "   " & dayStr & "." & monthStr & "." & yearStr & vbTab
         End If
 
         ret = ret & vbTab
@@ -245,14 +245,14 @@ Partial Public Class Main
             ' inputs. For codes 5, 6, 7, 8, 12, 20 and 22, specific was forced to 0 just
             ' above, so those rows must carry 0 in column 2.
             If tableClarificEventCode(k, 0) = eventCode And tableClarificEventCode(k, 2) = specific Then 'по кодам событий
-                s1 = tableClarificEventCode(k, 1)
-                s2 = " зоны "
+                eventName = tableClarificEventCode(k, 1)
+                zoneWord = " зоны "
 
                 Select Case tableClarificEventCode(k, 0) 'при некоторых кодах событий недостающая часть события не выводится
                     Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET
                         ' For these codes the zone word and the source fields are replaced by
                         ' tabs, and only the trimmed event name is printed.
-                        s2 = vbTab
+                        zoneWord = vbTab
                         srcName = vbTab
                         srcNum = vbTab
                 End Select
@@ -279,12 +279,12 @@ Partial Public Class Main
 
                 Select Case eventCode
                     Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET  'при некоторых кодах событий не выводится недостающая часть события
-                        ret = ret & Trim(s1)
+                        ret = ret & Trim(eventName)
                     Case Msg_Sh_ALERT, Msg_Sh_FIRE, Msg_Sh_BREAK, Msg_Sh_ATTENTION 'Отсутствует параметр specific 
-                        ret = ret & s1 & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " "
+                        ret = ret & eventName & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " "
                     Case Msg_Sh_ON, Msg_Sh_OFF
                         If specific = 0 Then
-                            ret = ret & s1 & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " "
+                            ret = ret & eventName & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " "
                         Else
                             ret = ret & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
                         End If
@@ -299,7 +299,7 @@ Partial Public Class Main
                     Case Msg_Sh_NORM, Msg_Sh_NORM_F, Msg_Sh_ALARM
                         ret = ret & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
                     Case Msg_Sh_Group_ON, Msg_Sh_Group_OFF
-                        ret = ret & s1 & " " & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
+                        ret = ret & eventName & " " & tableClarificEventCode(k, 3) & " " & change_17On_Alerts(numSection_Zone) & "  " & srcName & " " & srcNum & " " & tableClarificEventCode(k, 4)
                 End Select
 
                 '----------------------------- ВЫПОЛНЕНИЕ ЗАКЛЮЧИТЕЛЬНЫХ ДЕЙСТВИЙ -------------------

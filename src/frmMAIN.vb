@@ -17,15 +17,15 @@ Partial Public Class Main
     Private Function DecryptEventLog_UTC(ByVal eventCode As Integer, ByVal numSection_Zone As Integer, ByVal sourceCode As Integer, ByVal sourceNumber As Integer, ByVal specific As Integer, ByVal dateTime_ As Date, ByVal maskaZone1_8 As Integer, ByVal maskaZone9_16 As Integer, ByVal maskaZone17_24 As Integer, ByVal maskaZone25_32 As Integer) As String
         DecryptEventLog_UTC = ""
 
-        Dim strFinish As String
+        Dim eventName As String
         Dim strMiddl As String : strMiddl = ""
 
 
 
-        Dim tmpZon As String : tmpZon = ""
+        Dim zoneWord As String : zoneWord = ""
         Dim tmpSrc As String : tmpSrc = ""
-        Dim tmpNumb As String : tmpNumb = ""
-        Dim tmpTypeZone As String : tmpTypeZone = ""
+        Dim srcNum As String : srcNum = ""
+        Dim srcName As String : srcName = ""
 
         Dim i, tmp, j, stat, k As Integer
 
@@ -52,11 +52,11 @@ Partial Public Class Main
         End If
 
         If typeOutJM = 1 Then
-            strFinish = ""
-            tmpZon = ""
+            eventName = ""
+            zoneWord = ""
             strMiddl = ""
-            tmpTypeZone = ""
-            tmpNumb = ""
+            srcName = ""
+            srcNum = ""
             DecryptEventLog_UTC += vbTab & vbTab & vbTab
         Else
             DecryptEventLog_UTC += dateTime_
@@ -75,17 +75,17 @@ Partial Public Class Main
             'по table clarificEventCode
             If tableClarificEventCode(i, 0) = eventCode And tableClarificEventCode(i, 2) = specific Then
 
-                strFinish = tableClarificEventCode(i, 1)
+                eventName = tableClarificEventCode(i, 1)
 
                 'уточнение 
-                tmpZon = " зоны "
+                zoneWord = " зоны "
 
                 ' разделитель       
                 Select Case tableClarificEventCode(i, 0)
                     Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET
-                        tmpZon = vbTab
-                        tmpTypeZone = vbTab
-                        tmpNumb = vbTab
+                        zoneWord = vbTab
+                        srcName = vbTab
+                        srcNum = vbTab
                 End Select
 
                 'источник == код исполнительного устройства
@@ -97,13 +97,13 @@ Partial Public Class Main
                 Then
 
                     'расшифровка кода устройства
-                    tmpTypeZone = GetNameSourceDevOfCodeSourceDev(sourceCode)
+                    srcName = GetNameSourceDevOfCodeSourceDev(sourceCode)
 
                     If sourceCode = codeSource252IsDevice _
                     Or (sourceCode = codeSource254IsDevice And eventCode = Msg_Sh_ALERT) Then
-                        tmpNumb = ""
+                        srcNum = ""
                     Else
-                        tmpNumb = sourceNumber
+                        srcNum = sourceNumber
                     End If
 
                 End If
@@ -122,23 +122,23 @@ Partial Public Class Main
                 Select Case eventCode
                     Case Msg_START, Msg_Program_Is, Msg_INVALID, Msg_NORM_RE, Msg_Sh_ALERT_RESET
 
-                        DecryptEventLog_UTC += Trim(strFinish)
+                        DecryptEventLog_UTC += Trim(eventName)
 
                     Case Msg_Sh_FIRE, Msg_Sh_BREAK, Msg_Sh_ATTENTION ' [Otkluchena obwaya bl-ka po cikly.]
-                        DecryptEventLog_UTC += strFinish & " " & change_17On_Alerts(numSection_Zone) & _
-                                                      "  " & tmpTypeZone & " " & tmpNumb & " "
+                        DecryptEventLog_UTC += eventName & " " & change_17On_Alerts(numSection_Zone) & _
+                                                      "  " & srcName & " " & srcNum & " "
 
                     Case Msg_Sh_ALERT ' [Otkluchena obwaya bl-ka Bo vremya ALARM]
-                        DecryptEventLog_UTC += strFinish & " " & change_17On_Alerts(numSection_Zone) & _
-                                                      "  " & tmpTypeZone & " " & tmpNumb
+                        DecryptEventLog_UTC += eventName & " " & change_17On_Alerts(numSection_Zone) & _
+                                                      "  " & srcName & " " & srcNum
 
                     Case Msg_Sh_ON, Msg_Sh_OFF
                         If specific = 0 Then
-                            DecryptEventLog_UTC += strFinish & " " & change_17On_Alerts(numSection_Zone) & _
-                                                          "  " & tmpTypeZone & " " & tmpNumb & " "
+                            DecryptEventLog_UTC += eventName & " " & change_17On_Alerts(numSection_Zone) & _
+                                                          "  " & srcName & " " & srcNum & " "
                         Else
                             DecryptEventLog_UTC += tableClarificEventCode(i, 3) & " " & change_17On_Alerts(numSection_Zone) & _
-                                                          "  " & tmpTypeZone & " " & tmpNumb & " " & _
+                                                          "  " & srcName & " " & srcNum & " " & _
                                                         tableClarificEventCode(i, 4)
                         End If
 
@@ -148,23 +148,23 @@ Partial Public Class Main
                                                           " " & tableClarificEventCode(i, 4)
                         Else
                             DecryptEventLog_UTC += tableClarificEventCode(i, 3) & " " & change_17On_Alerts(numSection_Zone) & _
-                                                          "  " & tmpTypeZone & " " & tmpNumb & " " & _
+                                                          "  " & srcName & " " & srcNum & " " & _
                                                           tableClarificEventCode(i, 4)
                         End If
 
                     Case Msg_Sh_NORM, Msg_Sh_NORM_F, Msg_Sh_ALARM
                         DecryptEventLog_UTC += tableClarificEventCode(i, 3) & " " & change_17On_Alerts(numSection_Zone) & _
-                                                      "  " & tmpTypeZone & " " & tmpNumb & " " & _
+                                                      "  " & srcName & " " & srcNum & " " & _
                                                       tableClarificEventCode(i, 4)
 
                     Case Msg_Sh_Group_ON, Msg_Sh_Group_OFF
-                        DecryptEventLog_UTC += strFinish & ": "
+                        DecryptEventLog_UTC += eventName & ": "
                         If Trim(convPacketDataBrlOrKeyTMToStr(maskaZone9_16, maskaZone1_8)) = "" _
                         And Trim(convPacketDataBrlOrKeyTMToStr(maskaZone25_32, maskaZone17_24)) = "" Then
                         Else
                             DecryptEventLog_UTC += convPacketDataBrlOrKeyTMToStr(maskaZone1_8, maskaZone9_16) & convPacketDataBrlOrKeyTMToStr(maskaZone17_24, maskaZone25_32)
                         End If
-                        DecryptEventLog_UTC += tmpTypeZone & " " & tmpNumb & " " & _
+                        DecryptEventLog_UTC += srcName & " " & srcNum & " " & _
                                                tableClarificEventCode(i, 4)
                 End Select
 
