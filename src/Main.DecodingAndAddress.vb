@@ -240,7 +240,7 @@ Partial Public Class Main
 
         '------- Расшифровка наименования события и недостающей части -----
 
-        For k = 0 To __allNumEvent - 1 'по строкам таблицы
+        For k = 0 To countEventInTable - 1 'по строкам таблицы
             ' An entry matches only when both its event code and its specific value equal the
             ' inputs. For codes 5, 6, 7, 8, 12, 20 and 22, specific was forced to 0 just
             ' above, so those rows must carry 0 in column 2.

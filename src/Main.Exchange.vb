@@ -303,7 +303,7 @@ Partial Public Class Main
                         ''указатель даты-времени в секундах от 01.01.1970 (формат UNIX time), а потом достаем его по-подробней
                         ''Получим его младший байт
                         Dim codeMessage As Integer = 0
-                        Dim tIUF As Int64 = 0
+                        Dim unixTime_ As Int64 = 0
                         Dim dT As DateTime
                         codeMessage = buf_in(5) + (CInt(buf_in(6)) << 8)
                         ToolStripStatusLabel1.Text = "Получили параметрическую запись от прибора. "
@@ -314,9 +314,9 @@ Partial Public Class Main
                                 '' наша информация - начинается с 7-го байта
 
                                 lbTimeDevice.Text = ""
-                                tIUF = CLng(buf_in(7)) + (CLng(buf_in(8)) << 8) + (CLng(buf_in(9)) << 16) + (CLng(buf_in(10)) << 24)
+                                unixTime_ = CLng(buf_in(7)) + (CLng(buf_in(8)) << 8) + (CLng(buf_in(9)) << 16) + (CLng(buf_in(10)) << 24)
                                 ''Декодируем время и обновляем локально
-                                dT = myTrueConvertUnixToEasyDate(tIUF)
+                                dT = myTrueConvertUnixToEasyDate(unixTime_)
                                 lbTimeDevice.Text = Format(dT, "HH:mm:ss     dd.MM.yyyy")
                         End Select
 
@@ -390,16 +390,16 @@ Partial Public Class Main
                         Select Case buf_in(5)
 
                             Case cmd_JOURN_RESP
-                                Dim uNumType As Int64
-                                uNumType = CLng(buf_in(11)) + CLng(buf_in(12)) * 256 + CLng(buf_in(13)) * 256 * 256 + CLng(buf_in(14)) * 256 * 256 * 256
+                                Dim unixTime_ As Int64
+                                unixTime_ = CLng(buf_in(11)) + CLng(buf_in(12)) * 256 + CLng(buf_in(13)) * 256 * 256 + CLng(buf_in(14)) * 256 * 256 * 256
                                 If buf_in(6) = Msg_Sh_Group_ON Or buf_in(6) = Msg_Sh_Group_OFF Then
-                                    uNumType = CLng(buf_in(15)) + CLng(buf_in(16)) * 256 + CLng(buf_in(17)) * 256 * 256 + CLng(buf_in(18)) * 256 * 256 * 256
+                                    unixTime_ = CLng(buf_in(15)) + CLng(buf_in(16)) * 256 + CLng(buf_in(17)) * 256 * 256 + CLng(buf_in(18)) * 256 * 256 * 256
                                 End If
                                 Dim uNumDate, uNumTime As DateTime
 
                                 uNumDate = CDate("01.01.1970")
                                 Try
-                                    uNumTime = myTrueConvertUnixToEasyDate(uNumType)
+                                    uNumTime = myTrueConvertUnixToEasyDate(unixTime_)
                                 Catch ex As Exception
                                     MsgBox("Превышение даты 2038 года!", MsgBoxStyle.Information, "Дата переполнилась!")
                                 End Try
@@ -450,28 +450,26 @@ Partial Public Class Main
                                 '' Обновляем окно конфигурации прибора.
                                 Dim str_data_mssg As String = ""
                                 ''А только после этого обновляем окно инфомации о конфигурации прибора
-                                Dim static_cnt_zone As Integer
+                                Dim alertTime As Integer
                                 ''Это кол-во самого прибора
-                                Dim numOwnerRem, numOwnerSigns, uIDOfBtnSound, numOwnerDetect, stVersionRev, NumOfKeyTM, ID_Key_TM As Integer
-                                numOwnerRem = buf_in(6) ' Не используется
-                                numOwnerSigns = buf_in(7)
-                                uIDOfBtnSound = buf_in(8) ' Индекс звонка управления
-                                numOwnerDetect = buf_in(9) 'Тип прибора - определяет дескриптор привязки
-                                stVersionRev = buf_in(10) 'Ревизия ПО прибора
-                                static_cnt_zone = buf_in(11) ' Конфигурации зон
-                                NumOfKeyTM = buf_in(12) ' Количество зон в 1-м адресуемом приборе
+                                Dim freqLitera, intervalDetect, relayMode, delayInOut, autoArmBtn, lineControl, intervalAlert As Integer
+                                freqLitera = buf_in(6) ' Номер частотной литеры
+                                intervalDetect = buf_in(7) ' Интервал извещений охранных извещателей
+                                relayMode = buf_in(8) ' Режим реле
+                                delayInOut = buf_in(9) ' Задержка на вход и выход
+                                autoArmBtn = buf_in(10) ' Автопостановка кнопок на охрану
+                                alertTime = buf_in(11) ' Время оповещения при пожаре
+                                lineControl = buf_in(12) ' Контроль линий оповещения и Порта ТМ
                                 nDETMax = buf_in(13) ' Количество адресуемых приборов в системе
                                 nREMMax = buf_in(14) ' Количество пультов управления в системе
-                                ID_Key_TM = buf_in(15) '  Код пульта управления
-                                ''Числа: 00 - 1 зона на прибор (Вектор), 01 - 4 зона на прибор (Мираж),
-                                ''02 - 2-е зоны на прибор (Вектор-М).
-                                Dim typeDev As Integer
+                                intervalAlert = buf_in(15) ' Интервал извещений оповещателей
+                                Dim keyLock As Integer
 
-                                typeDev = buf_in(16)
+                                keyLock = buf_in(16) ' Блокировка клавиатуры
 
                                 nDET_ = 0
                                 nREM_ = 0
-                                winConfSyst.AppendText(convConfToStrNew(numOwnerRem, numOwnerSigns, uIDOfBtnSound, numOwnerDetect, stVersionRev, static_cnt_zone, NumOfKeyTM, nDETMax, nREMMax, ID_Key_TM, typeDev))
+                                winConfSyst.AppendText(convConfToStrNew(freqLitera, intervalDetect, relayMode, delayInOut, autoArmBtn, alertTime, lineControl, nDETMax, nREMMax, intervalAlert, keyLock))
                                 countCalcStrGlob = 9
 
                                 ''Все равно посылаем пустой пакет... если это нужно

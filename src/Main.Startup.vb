@@ -31,7 +31,7 @@ Partial Public Class Main
         typeOutJM = 2      ' - это для отладка
 
         ' This counts entries, not the top index. A table indexed 0..49 gives 50.
-        __allNumEvent = UBound(tableClarificEventCode) + 1
+        countEventInTable = UBound(tableClarificEventCode) + 1
 
         exitTimer2 = True
 

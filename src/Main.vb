@@ -373,7 +373,7 @@ Partial Public Class Main
     Const Msg_Sh_BREAK As Integer = &HC       ' line shorting 12
 
     Const allNumEvent As Integer = &H4E       ' 78-всего событий иходных
-    Dim __allNumEvent As Integer       ' всего событий иходных
+    Dim countEventInTable As Integer       ' всего событий иходных
 
     Dim tableClarificEventCode(,) As String = {
         {"1", "Взятие на охрану", "0", "", ""},

@@ -70,7 +70,7 @@ Partial Public Class Main
         End Select
 
         ' Верхний цикл
-        For i = 0 To __allNumEvent - 1
+        For i = 0 To countEventInTable - 1
 
             'по table clarificEventCode
             If tableClarificEventCode(i, 0) = eventCode And tableClarificEventCode(i, 2) = specific Then
