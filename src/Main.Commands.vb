@@ -204,7 +204,7 @@ Partial Public Class Main
 
             ' SerialPort refuses a PortName change while open, so the port is closed first.
             If (SerialPort1.IsOpen) Then SerialPort1.Close()
-            SerialPort1.PortName() = "com" & Trim((newValueComPort))
+            SerialPort1.PortName() = "com" & Trim(newValueComPort)
             SerialPort1.BaudRate = 38400
             SerialPort1.StopBits = StopBits.Two
 
@@ -328,7 +328,7 @@ Partial Public Class Main
 
                 outNum = tmpNum1
             Catch ex As Exception
-                outNum = CStr("-")
+                outNum = "-"
             End Try
         End If
 
@@ -484,7 +484,7 @@ Partial Public Class Main
 
         countStrInWinJrnEvnMon = 0
 
-        ToolStripStatusLabel1.Text = "Мониторинг событий прибора: " & CStr(0) & " событий принято."
+        ToolStripStatusLabel1.Text = "Мониторинг событий прибора: 0 событий принято."
 
     End Sub
     Private Sub btnSaveMonitor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveMonitor.Click
@@ -767,36 +767,12 @@ STEP1:
                                         ByRef BLA_ As Integer _
                                         ) As String
 
-        Dim countParam As Integer = 1
         Dim beginStrConf As Integer = 0
         Dim tmpStrParam As String = ""
-        Dim tmpStrTmFrmt As String = ""
-        Dim convNewStr As String = ""
-        Dim beginIndParam As Integer = 0
-        Dim delFlag As Boolean = False
-        Dim tmpStr As String = ""
-        Dim tmpForDaly As String = ""
-        Dim x_UstDist3 As Integer = 0
-        Dim tmpInt As Integer = 0
-        Dim tmpStr_ As String = ""
-        Dim i_Det As Integer = 0
-        Dim i_Rem As Integer = 0
-        Dim tmpTableNum As Integer = 0
-        Dim dataTimeNow As String = ""
-        Dim tmpStr__ As String = ""
-        Dim numParam As Integer = 0
 
-        convNewStr = ""
         beginStrConf = 0
 
-        numParam = 0
-
-        '' ОПРЕДЕЛЕНИЕ ТЕКУЩЕЙ ДАТЫ
-        dataTimeNow = Format(Now, "HH:mm:ss  dd.MM.yy")
-
         '' ОПРЕДЕЛЕНИЕ ДАННЫХ О СТАТУСЕ ИЗВЕЩАТЕЛЕЙ
-        delFlag = False
-        tmpStr = ""
         tmpStrParam = ""
 
         '' ОПРЕДЕЛЕНИЕ ДАННЫХ ОБ ОХРАННЫХ ИЗВЕЩАТЕЛЯХ

@@ -395,9 +395,8 @@ Partial Public Class Main
                                 If buf_in(6) = Msg_Sh_Group_ON Or buf_in(6) = Msg_Sh_Group_OFF Then
                                     unixTime_ = CLng(buf_in(15)) + CLng(buf_in(16)) * 256 + CLng(buf_in(17)) * 256 * 256 + CLng(buf_in(18)) * 256 * 256 * 256
                                 End If
-                                Dim uNumDate, uNumTime As DateTime
+                                Dim uNumTime As DateTime
 
-                                uNumDate = CDate("01.01.1970")
                                 Try
                                     uNumTime = myTrueConvertUnixToEasyDate(unixTime_)
                                 Catch ex As Exception
@@ -448,7 +447,6 @@ Partial Public Class Main
                                 ToolStripStatusLabel1.Text = "Получена конфигурация прибора."
 
                                 '' Обновляем окно конфигурации прибора.
-                                Dim str_data_mssg As String = ""
                                 ''А только после этого обновляем окно инфомации о конфигурации прибора
                                 Dim alertTime As Integer
                                 ''Это кол-во самого прибора

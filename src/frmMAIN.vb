@@ -18,16 +18,14 @@ Partial Public Class Main
         DecryptEventLog_UTC = ""
 
         Dim eventName As String
-        Dim strMiddl As String : strMiddl = ""
 
 
 
         Dim zoneWord As String : zoneWord = ""
-        Dim tmpSrc As String : tmpSrc = ""
         Dim srcNum As String : srcNum = ""
         Dim srcName As String : srcName = ""
 
-        Dim i, tmp, j, stat, k As Integer
+        Dim i, j As Integer
 
         Select Case eventCode
             Case 10                                     ' 10 десятичное == A  шестнадцатиричное
@@ -54,7 +52,6 @@ Partial Public Class Main
         If typeOutJM = 1 Then
             eventName = ""
             zoneWord = ""
-            strMiddl = ""
             srcName = ""
             srcNum = ""
             DecryptEventLog_UTC += vbTab & vbTab & vbTab
@@ -107,16 +104,6 @@ Partial Public Class Main
                     End If
 
                 End If
-
-                If tableClarificEventCode(i, 0) = 141 Or tableClarificEventCode(i, 0) = 142 Then
-                End If
-
-                Dim tmpByteFor As Integer
-                Dim tmp_i As Integer
-                Dim j_tmp As Integer
-                tmpByteFor = 0
-                tmp_i = 0
-                j_tmp = 0
 
 
                 Select Case eventCode
@@ -223,7 +210,7 @@ find_event:
         date2 = #8/14/1959#
         date1 = #1/1/1970#
 
-        convertUnixToEasyDate = CDate(DateAdd(DateInterval.Second, unixDate, date1))
+        convertUnixToEasyDate = DateAdd(DateInterval.Second, unixDate, date1)
 
     End Function
 
@@ -360,7 +347,6 @@ find_event:
         Dim tmp As Byte
         Dim i As Byte
         Dim k As ULong
-        Dim kk As Integer
 
 
         Dim length As Byte = data_(3)
