@@ -582,6 +582,4 @@ Partial Public Class Main
             Return True
         End If
     End Function
-#Region "Designer Code"
-#End Region
 End Class
